@@ -1,0 +1,54 @@
+Partial Class fMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
+    Friend WithEvents ToolStripStatusLabel1 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents statusRA As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents statusDec As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents statusAlt As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents statusSize As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents statusLocation As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents statusValue As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents statusMag As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents statusAz As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ToolStripStatusLabel2 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents TestToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ViewToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FITSHeaderToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ContextMenuStrip1 As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ZoomToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ZoomToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ZoomToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ZoomToolStripMenuItem3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmdFitImage As System.Windows.Forms.Button
+    Friend WithEvents cmdZoomIn As System.Windows.Forms.Button
+    Friend WithEvents cmdZoomOut As System.Windows.Forms.Button
+    Friend WithEvents cmdBrighter As System.Windows.Forms.Button
+    Friend WithEvents cmdDimmer As System.Windows.Forms.Button
+    Friend WithEvents cmdAutoScale As System.Windows.Forms.Button
+    Friend WithEvents ParametersToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents chkExtracted As System.Windows.Forms.CheckBox
+    Friend WithEvents lblStatus As System.Windows.Forms.Label
+    Friend WithEvents ProcessToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmdLevels As System.Windows.Forms.Button
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents cmdFitsHeader As System.Windows.Forms.Button
+    Friend WithEvents cmdOpen As System.Windows.Forms.Button
+    Friend WithEvents cmdSave As System.Windows.Forms.Button
+    Friend WithEvents chkMatched As System.Windows.Forms.CheckBox
+    Friend WithEvents chkCatalog As System.Windows.Forms.CheckBox
+    Friend WithEvents ToolsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FocusRunImageAnalysisToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OpenFileDialog2 As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents chkPhotometry As System.Windows.Forms.CheckBox
+    Friend WithEvents MemoryUsageToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TableToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents FakeGaussianStarToolStripMenuItem As System.Windows.Forms.ToolStripSeparator
+End Class
