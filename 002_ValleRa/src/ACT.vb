@@ -199,13 +199,13 @@ Public Class ACT
         Lmbda = DegToRad(Latitude)
 
         ' Hr is the colatitude and Dc the polar distance, both in radians.
-        Hr = HALFPI - Lmbda
-        Dc = HALFPI - DecRadApp
+        Hr = PiOverTwo - Lmbda
+        Dc = PiOverTwo - DecRadApp
         DeltaRA = LSTRad - RARadApp
         ' Ha is the hour angle shifted by a quarter turn so the terms below land in the horizon
         ' frame. Example: an object on the meridian (LST = RA) with Dec equal to the latitude
         ' gives Ha = -PI/2 and X = (0, 0, 1), the zenith.
-        Ha = -(HALFPI + DeltaRA)
+        Ha = -(PiOverTwo + DeltaRA)
         X.Y = -Math.Cos(Ha) * Math.Sin(Dc)
         X.X = Math.Sin(Ha) * Math.Sin(Dc) * Math.Cos(Hr) + Math.Cos(Dc) * Math.Sin(Hr)
         X.Z = Math.Cos(Dc) * Math.Cos(Hr) - Math.Sin(Ha) * Math.Sin(Dc) * Math.Sin(Hr)
@@ -253,7 +253,7 @@ Public Class ACT
         Dim XH As Double, XD As Double, XV As Double
 
         ' Latitude is in degrees here, as in ApparentToX; LambdaOfs is the colatitude in radians.
-        LambdaOfs = HALFPI - Latitude * DEGRAD
+        LambdaOfs = PiOverTwo - DegToRad(Latitude)
         Rp = R
         If Refraction Then
             'Correct for refraction.
@@ -333,7 +333,7 @@ Public Class ACT
         '   Positive Phi is to the west, while positive Az is to the east. 
         'Inputs: Alt (Deg), Az (Deg)
         'Outputs: Theta (Rad), Phi(Rad)
-        Theta = HALFPI - DegToRad(Alt)
+        Theta = PiOverTwo - DegToRad(Alt)
         ' Az grows to the east and Phi to the west, hence the sign change. Example: Alt 30, Az 90
         ' gives Theta = 60 degrees (1.047 rad) and Phi = 270 degrees.
         Phi = -DegToRad(Az)
@@ -341,10 +341,10 @@ Public Class ACT
     End Sub
     Public Shared Sub ThetaPhiToAltAz(ByVal Theta As Double, ByVal Phi As Double, ByRef Alt As Double, ByRef Az As Double)
         'Conversion from the Theta, Phi system to the Alt-Az system. 
-        '1)First, Theta is translated to alt (HALFPI - Theta)
+        '1)First, Theta is translated to alt (PiOverTwo - Theta)
         '2)Then, Phi is translated to Az by the negative. 
         '3)If Az < 0, then 360 is added to az to make it positive.
-        Alt = RadToDeg(HALFPI - Theta)
+        Alt = RadToDeg(PiOverTwo - Theta)
         Az = -RadToDeg(Phi)
         ' With Phi in 0..2*PI, Az starts in -360..0. One shift of 360 brings it to 0..360, and an
         ' exact 360 becomes 0.

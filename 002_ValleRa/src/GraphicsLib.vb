@@ -277,9 +277,9 @@ Public Class GraphicsLib
         If Not IsNothing(grph) Then
             Dim MyPen As Pen = New Pen(color, Width)
             If Clip Then
-                If ClipLine(S0.X, S0.Y, S1.X, S1.Y) Then grph.DrawLine(MyPen, S0.X, S0.Y, S1.X, S1.Y)
+                If ClipLine(S0.X, S0.Y, S1.X, S1.Y) Then grph.DrawLine(MyPen, CSng(S0.X), CSng(S0.Y), CSng(S1.X), CSng(S1.Y))
             Else
-                grph.DrawLine(MyPen, S0.X, S0.Y, S1.X, S1.Y)
+                grph.DrawLine(MyPen, CSng(S0.X), CSng(S0.Y), CSng(S1.X), CSng(S1.Y))
             End If
             MyPen.Dispose()
         End If

@@ -413,7 +413,7 @@ Partial Public Class MatchLib
 
         Flag = True
         If RA2000 < 0 Or RA2000 > MathLib.TwoPi Then Flag = False
-        If Dec2000 < -MathLib.HalfPi Or Dec2000 > MathLib.HalfPi Then Flag = False
+        If Dec2000 < -MathLib.PiOverTwo Or Dec2000 > MathLib.PiOverTwo Then Flag = False
 
         If Flag Then
             PL.HaveStartingCoords = True
@@ -472,7 +472,7 @@ Partial Public Class MatchLib
 
         Flag = True
         If RA2000 < 0 Or RA2000 > MathLib.TwoPi Then Flag = False
-        If Dec2000 < -MathLib.HalfPi Or Dec2000 > MathLib.HalfPi Then Flag = False
+        If Dec2000 < -MathLib.PiOverTwo Or Dec2000 > MathLib.PiOverTwo Then Flag = False
 
         If Flag Then
             PL.HaveStartingCoords = True

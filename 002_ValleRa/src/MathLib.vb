@@ -1594,6 +1594,47 @@ Label6:
 		Next K
 		BipolySurface = Sum
 	End Function
+	Public Shared Function BiPolyFit(ByVal X() As Double, ByVal Y() As Double, ByVal Z() As Double, ByVal N As Integer, ByRef C() As Double, ByVal NC As Integer) As Double
+		' Least-squares fit of Z over points 0..N-1 to the bipolynomial terms 0..NC, so that
+		' BipolySurface(C, NC, X, Y) evaluates it. Returns the RMS residual in the units of Z.
+		Dim W(N) As Double
+		Dim I As Integer
+		For I = 0 To N - 1
+			W(I) = 1.0#
+		Next I
+		BiPolyFit = BiPolyFitW(W, X, Y, Z, N, C, NC)
+	End Function
+	Public Shared Function BiPolyFitW(ByVal W() As Double, ByVal X() As Double, ByVal Y() As Double, ByVal Z() As Double, ByVal N As Integer, ByRef C() As Double, ByVal NC As Integer) As Double
+		' Weighted least-squares fit of Z to the bipolynomial terms 0..NC, with weight W() on each
+		' squared residual. Returns the weighted RMS residual, Sqrt(Sum(W*R^2)/Sum(W)).
+		Dim M(NC + 1, NC + 1) As Double
+		Dim B(NC + 1) As Double
+		Dim T(NC) As Double
+		Dim I, J, K As Integer
+		Dim R, Sum, SumW As Double
+		ReDim C(NC)
+		For I = 0 To N - 1
+			For K = 0 To NC
+				T(K) = BipolyTerm(K, X(I), Y(I))
+			Next K
+			For J = 0 To NC
+				B(J + 1) += W(I) * Z(I) * T(J)
+				For K = 0 To NC
+					M(J + 1, K + 1) += W(I) * T(J) * T(K)
+				Next K
+			Next J
+		Next I
+		MatrixInversion(M, B, NC + 1)
+		For J = 0 To NC
+			C(J) = B(J + 1)
+		Next J
+		For I = 0 To N - 1
+			R = Z(I) - BipolySurface(C, NC, X(I), Y(I))
+			Sum += W(I) * R * R
+			SumW += W(I)
+		Next I
+		If SumW > 0.0# Then BiPolyFitW = Sqrt(Sum / SumW)
+	End Function
 	Public Shared Function ClippedMean(ByRef A() As Double, ByVal N As Integer, ByVal ClipLevel As Double) As Double
 		' Returns mean with clipping, then recompute
 		Dim Mean, StD, Lower, Upper, Count As Double
