@@ -417,7 +417,7 @@ FoundIt:
         Dim parms(10000, 100) As String, NumRows, NumColumns As Integer
         ReDim Star(10000)
         NumStars = 0
-        ReadCSV(FileName, parms, NumRows, NumColumns)
+        StringLib.ReadCSV(FileName, parms, NumRows, NumColumns)
 
         With ImParms
             .VersionNum = parms(0, 0)

@@ -191,4 +191,7 @@ Public Class fBispectrum
     Private Sub fMasterDark_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         IsLoaded = True
     End Sub
+    Private Sub ProcessCube(ByRef Im As ImageLib.ImageType, ByRef ImProc As ImageLib.ImageType)
+    End Sub
+
 End Class

@@ -70,7 +70,7 @@ Public Class fCalcAstrometricStatistics
         Dim S(10000, 100) As String
         ReDim Star(10000)
         NumStars = 0
-        ReadCSV(FileName, S, NumRows, NumCols)
+        StringLib.ReadCSV(FileName, S, NumRows, NumCols)
         ' Header values sit in fixed rows of column 0 and are converted from text implicitly, so a
         ' non-numeric cell other than the airmass throws.
         ImParms.NumMatched = S(0, 0)

@@ -77,7 +77,7 @@ Public Class fDeconvolution
             lblStatus.Text = "Magnitude of PSF PSD"
             Application.DoEvents()
             Magnitude(M, PSFCdata, PSFPSDMag)
-            MinMax(PSFPSDMag, N, MinVal, MaxVal)
+            MathLib.MinMax(PSFPSDMag, N, MinVal, MaxVal)
             Put("PSF PSD Min = " & MinVal)
             Put("PSF PSD Max = " & MaxVal)
             For j = 0 To N - 1

@@ -145,7 +145,7 @@ Public Class fElongation
         ' Star is ByRef, so this resizes the caller's array to 10001 slots on every file.
         ReDim Star(10000)
         NumStars = 0
-        ReadCSV(FileName, S, NumHdrRows, NumHdrCols)
+        StringLib.ReadCSV(FileName, S, NumHdrRows, NumHdrCols)
         ' Each cell is converted implicitly to the field's type, so a non-numeric cell in a
         ' numeric field throws.
         ImParms.VersionNum = S(0, 0)

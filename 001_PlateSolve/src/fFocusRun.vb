@@ -461,6 +461,29 @@ Public Class fFocusRun
 
     End Sub
 
+    Public Sub DrawTable(Left As Integer, Top As Integer)
+        ' Lays out the header row (ElementHeight high) and the cells; TableHeight ends at the
+        ' table's bottom edge.
+
+        Dim X, Y As Integer
+        TableLeft = Left : TableTop = Top
+        Y = TableTop : X = TableLeft
+        For col = 0 To NumColumns - 1
+            If HasHeaderRow Then UpdateLabel(lblHeader(col), X, Y, ElementWidth(col), ElementHeight, HeaderColor)
+            X += ElementWidth(col)
+        Next col
+        If HasHeaderRow Then Y += ElementHeight
+        For row = 0 To NumRows - 1
+            X = TableLeft
+            For col = 0 To NumColumns - 1
+                UpdateLabel(lblTable(col, row), X, Y + row * ElementHeight, ElementWidth(col), ElementHeight, If(row = SelectedRow, SelectedColor, TableColor))
+                X += ElementWidth(col)
+            Next col
+        Next row
+        TableWidth = X : TableHeight = Y + NumRows * ElementHeight
+
+    End Sub
+
     Public Sub DrawImageTable(NumImages As Integer)
         ' Draw a table of image properties
 

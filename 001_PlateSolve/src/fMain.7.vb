@@ -12,4 +12,7 @@ Partial Public Class fMain
         Dim jmax As Integer
     End Structure
 
+    Public Sub LuckyImaging()
+    End Sub
+
 End Class

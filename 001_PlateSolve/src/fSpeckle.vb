@@ -261,7 +261,7 @@ Public Class fSpeckle
             ' the case where it was checked before.
             rbReference.Checked = True
             ' DisplayPS uses ImPSFPSD.DataMax as the numerator of the deconvolution gain.
-            MinMax(ImPSFPSD)
+            ImageLib.MinMax(ImPSFPSD)
             DisplayPS(True)
         End If
     End Sub
@@ -301,7 +301,7 @@ Public Class fSpeckle
             ' DisplayPS passes M to ReOrder and CFFT2D, so it must match this file's N.
             M = GetM(CInt(N))
             ReDim fMain.ImageData(0).Data(N, N)
-            MinMax(ImDSPSD)
+            ImageLib.MinMax(ImDSPSD)
             Display.Icen = N / 2
             Display.Jcen = N / 2
             DisplayPS(True)
@@ -814,9 +814,9 @@ Exit1:
                 N = ImDSPSD.N1
                 M = GetM(CInt(N))
                 ReDim fMain.ImageData(0).Data(N, N)
-                MinMax(ImDSPSD)
+                ImageLib.MinMax(ImDSPSD)
                 rbReference.Checked = True
-                MinMax(ImPSFPSD)
+                ImageLib.MinMax(ImPSFPSD)
                 Display.Icen = N / 2
                 Display.Jcen = N / 2
                 DisplayPS(IsFirst)
@@ -828,7 +828,7 @@ Exit1:
                 N = ImDSPSD.N1
                 M = GetM(CInt(N))
                 ReDim fMain.ImageData(0).Data(N, N)
-                MinMax(ImDSPSD)
+                ImageLib.MinMax(ImDSPSD)
                 ' PSFName is non-empty here even when the reference file was missing, so
                 ' unchecking rbReference is what keeps DisplayPS from using the old ImPSFPSD.
                 rbReference.Checked = False

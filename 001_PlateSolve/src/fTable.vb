@@ -100,6 +100,31 @@ Partial Public Class fTable
         If NumColumns > 8 And Width8 > 0 Then ElementWidth(8) = Width8
 
     End Sub
+    ''' <summary>
+    ''' Places the header row (when there is one) and the cells, row r at TableTop + HeaderHeight +
+    ''' r * ElementHeight. TableWidth and TableHeight are left at the table's right and bottom edges.
+    ''' </summary>
+    Public Sub DrawTable(ByVal Left As Integer, ByVal Top As Integer)
+        Dim c, r, X, Y As Integer
+        TableLeft = Left
+        TableTop = Top
+        Y = TableTop
+        X = TableLeft
+        For c = 0 To NumColumns - 1
+            If HasHeaderRow Then UpdateLabel(lblHeader(c), X, Y, ElementWidth(c), HeaderHeight, HeaderColor)
+            X += ElementWidth(c)
+        Next
+        If HasHeaderRow Then Y += HeaderHeight
+        For r = 0 To NumRows - 1
+            X = TableLeft
+            For c = 0 To NumColumns - 1
+                UpdateLabel(lblTable(c, r), X, Y + r * ElementHeight, ElementWidth(c), ElementHeight, If(r = SelectedRow, SelectedColor, TableColor))
+                X += ElementWidth(c)
+            Next
+        Next
+        TableWidth = X
+        TableHeight = Y + NumRows * ElementHeight
+    End Sub
     Public Sub InitTable(ByVal Rows As Integer, Optional ByVal ElHeight As Integer = 22, Optional ByVal HasHeader As Boolean = False, Optional ByVal HHeight As Integer = 22)
         Dim c, r As Integer
         NumRows = Rows

@@ -53,7 +53,7 @@ Public Class fTrajectories
         NumStars = 0
         Put("Processing CSV file " & FileName)
         Dim NumRows, NumCols As Integer
-        ReadCSV(FileName, S, NumRows, NumCols)
+        StringLib.ReadCSV(FileName, S, NumRows, NumCols)
         ' Rows 0 to 3 are header rows; star data starts at row 4.
         For Row = 4 To NumRows - 1
             ' JD comes from the header cell S(1,0), so every star in one file gets the same JD.

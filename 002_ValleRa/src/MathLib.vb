@@ -1594,6 +1594,8 @@ Label6:
 		Next K
 		BipolySurface = Sum
 	End Function
+	Public Shared Function FitBiPolyTrajectory(ByVal P() As TrajPointType, ByVal NumP As Integer, ByVal Degree As Integer, ByRef Ax() As Double, ByRef Ay() As Double, ByRef FitErr As Double, ByRef MedianSEMP As Double, ByRef TrajLength As Double) As Boolean
+	End Function
 	Public Shared Function BiPolyFit(ByVal X() As Double, ByVal Y() As Double, ByVal Z() As Double, ByVal N As Integer, ByRef C() As Double, ByVal NC As Integer) As Double
 		' Least-squares fit of Z over points 0..N-1 to the bipolynomial terms 0..NC, so that
 		' BipolySurface(C, NC, X, Y) evaluates it. Returns the RMS residual in the units of Z.

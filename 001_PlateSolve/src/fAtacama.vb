@@ -1,0 +1,3 @@
+Public Class fAtacama
+
+End Class

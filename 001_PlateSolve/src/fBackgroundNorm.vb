@@ -1,0 +1,3 @@
+Public Class fBackgroundNorm
+
+End Class

@@ -1,0 +1,6 @@
+Public Class fPhotometry
+
+    Public Sub AutoDetect()
+    End Sub
+
+End Class

@@ -1,0 +1,3 @@
+Public Class fPlateSolveDirectory
+
+End Class

@@ -1,0 +1,3 @@
+Public Class fPlateSolveFolder
+
+End Class

@@ -1,0 +1,3 @@
+Public Class fProcessImage
+
+End Class

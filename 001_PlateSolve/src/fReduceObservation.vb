@@ -1,0 +1,3 @@
+Public Class fReduceObservation
+
+End Class

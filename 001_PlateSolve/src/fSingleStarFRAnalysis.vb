@@ -1,0 +1,6 @@
+Public Class fSingleStarFRAnalysis
+
+    Public Sub AnalyzeFocusRun()
+    End Sub
+
+End Class

@@ -1,0 +1,37 @@
+Imports PlateSolve
+Imports PlateSolve.My
+
+''' <summary>
+''' The program's own default form instances, driven on the UI thread as a user drives them.
+''' </summary>
+Friend Module Prog
+    Public ReadOnly Property Forms As MyProject.MyForms
+        Get
+            Return MyProject.Forms
+        End Get
+    End Property
+
+    ''' <summary>The command line that fMain_Load reads, in place of the test runner's own.</summary>
+    Public Sub CommandLine(ParamArray Args() As String)
+        GetType(Microsoft.VisualBasic.ApplicationServices.ConsoleApplicationBase).GetProperty("InternalCommandLine",
+            Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(MyProject.Application, New ObjectModel.ReadOnlyCollection(Of String)(Args))
+    End Sub
+
+    ''' <summary>Shows the main window (its Load reads the config) with the synthetic catalog configured.</summary>
+    Public Sub Start()
+        Sky.MakeCatalog()
+        CommandLine()
+        If Not Forms.fMain.Visible Then Forms.fMain.Show()
+        Config.CatDir = Sky.CatDir
+        Config.UDCatDir = Sky.CatDir
+        ValleRa.UCAC4.UCAC4Dir = Sky.CatDir
+        UI.Pump()
+    End Sub
+
+    ''' <summary>Opens a file the way File > Open Image does after its dialog.</summary>
+    Public Sub Open(FileName As String)
+        Start()
+        Forms.fMain.OpenImageAndDisplay(FileName)
+        UI.Pump()
+    End Sub
+End Module
