@@ -23,8 +23,9 @@ Friend Module Prog
         CommandLine()
         If Not Forms.fMain.Visible Then Forms.fMain.Show()
         Config.CatDir = Sky.CatDir
-        Config.UDCatDir = Sky.CatDir
+        Config.UDCatDir = Sky.UDDir
         ValleRa.UCAC4.UCAC4Dir = Sky.CatDir
+        ValleRa.GaiaDR2.UDcatDir = Sky.UDDir
         UI.Pump()
     End Sub
 

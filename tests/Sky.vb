@@ -1,11 +1,13 @@
 ''' <summary>
 ''' Synthetic test data in the code's own on-disk layout: a UCAC4 catalog (180 zone files, the
-''' column-major Index.UC4, the Mag14 subset), an Orca file pair, and FITS images rendered from it.
+''' column-major Index.UC4, the Mag14 subset), an Orca file pair, a Gaia DR2 UD catalog of the same
+''' stars (1800 band files and the index the library builds), and FITS images rendered from it.
 ''' </summary>
 Public Module Sky
     Public Const RADeg As Double = 150.0
     Public Const DecDeg As Double = 20.0
-    Public ReadOnly CatDir As String = Path.Combine(Path.GetTempPath(), "PlateSolveTestSky")
+    Public ReadOnly CatDir As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "sky")
+    Public ReadOnly UDDir As String = Path.Combine(CatDir, "UD")
     Private Made As Boolean
 
     Public Structure Star
@@ -13,8 +15,9 @@ Public Module Sky
         Dim DecmAS As Integer
         Dim Mag As Short
     End Structure
+    Public ReadOnly Stars As New List(Of Star)
 
-    ''' <summary>Writes the catalog once per run: NumStars stars within RadiusDeg of the field centre.</summary>
+    ''' <summary>Writes the catalogs once per run: NumStars stars within RadiusDeg of the field centre.</summary>
     Public Function MakeCatalog(Optional NumStars As Integer = 600, Optional RadiusDeg As Double = 1.2) As String
         If Made Then Return CatDir
         Dim Rnd As New Random(1234)
@@ -31,11 +34,13 @@ Public Module Sky
             Dim RA = RADeg + R * Math.Cos(A) / Math.Cos(Dec * Math.PI / 180)
             ' Magnitudes 9 to 16, more faint stars than bright ones.
             Dim Mag = 16.0 - 7.0 * Rnd.NextDouble() ^ 2
-            Zones(CInt(Int(Dec + 90))).Add(MakeStar(RA, Dec, Mag))
+            Stars.Add(MakeStar(RA, Dec, Mag))
+            Zones(CInt(Int(Dec + 90))).Add(Stars.Last)
         Next
         WriteZones(Path.Combine(CatDir, "UC4"), Zones, 99999)
         WriteZones(Path.Combine(CatDir, "UC4Mag14"), Zones, 14000)
         WriteOrca(Path.Combine(CatDir, "Orca"))
+        WriteUD()
         Made = True
         Return CatDir
     End Function
@@ -76,6 +81,39 @@ Public Module Sky
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The same stars as Gaia UD band files (0.1 degree bands, sorted by RA), with three faint
+    ''' fillers a band so that every file exists and index entry (10,10) is non-zero, indexed by the
+    ''' library's own builder.
+    ''' </summary>
+    Private Sub WriteUD()
+        If Directory.Exists(UDDir) Then Directory.Delete(UDDir, True)
+        Directory.CreateDirectory(UDDir)
+        GaiaDR2.UDcatDir = UDDir
+        Dim Bands(1799) As List(Of GaiaDR2.UDCatType)
+        For B = 0 To 1799
+            Bands(B) = New List(Of GaiaDR2.UDCatType)
+            For Each RA In {0.5, 10.5, 359.5}
+                Bands(B).Add(UDStar(RA, (B + 0.5) / 10 - 90, 20.0))
+            Next
+        Next
+        For Each S In Stars
+            Dim Dec = S.DecmAS / 3600000.0
+            Bands(CInt(Int(10 * (Dec + 90)))).Add(UDStar(S.RAmAS / 3600000.0, Dec, S.Mag / 1000.0))
+        Next
+        For B = 0 To 1799
+            Dim L = Bands(B).OrderBy(Function(U) U.RAint).ToArray()
+            GaiaDR2.WriteUDCat(Path.Combine(UDDir, GaiaDR2.MakeUDFileNameFromBand(B)), L, L.Length)
+        Next
+        GaiaDR2.MakeGaiaUDIndexFile()
+    End Sub
+
+    Private Function UDStar(RA As Double, Dec As Double, G As Double) As GaiaDR2.UDCatType
+        Dim S As GaiaDR2.GaiaDR2Type
+        S.RA = RA : S.Dec = Dec : S.Gmag = CSng(G)
+        Return GaiaDR2.MakeUDCatRecord(S)
+    End Function
+
     Private Sub WriteOrca(Dir As String)
         Directory.CreateDirectory(Dir)
         Using W As New BinaryWriter(File.Create(Path.Combine(Dir, "DistOrca0025.orc")))
@@ -95,8 +133,8 @@ Public Module Sky
                               Optional Rotation As Double = 0, Optional N As Integer = 512, Optional RMSDiam As Double = 2.5) As ImageLib.ImageType
         MakeCatalog()
         MatchLib.SetCatalogLocation(CatDir)
-        ' 9 micron pixels at 2000 mm give 0.928 arcsec per pixel... scaled by N for a 0.5 degree field.
-        Dim FL = 512.0 * 9.0 / 1000.0 / (0.5 * Math.PI / 180) * 512 / N
+        ' 9 micron pixels; the focal length makes N pixels span half a degree.
+        Dim FL = N * 9.0 / 1000.0 / (0.5 * Math.PI / 180)
         Dim Im = ImageLib.MakeImageFromUCAC4(RADegC * Math.PI / 180, DecDegC * Math.PI / 180, Rotation, N, N, 9.0, 9.0, FL, 22.0, 2000.0, 10.0, RMSDiam)
         ImageLib.WriteFITS(Im, Path.Combine(CatDir, FileName))
         Return Im
