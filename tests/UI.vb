@@ -5,8 +5,8 @@ Imports System.Windows.Forms
 
 ''' <summary>
 ''' Runs every form of the tests on one thread, as the program's own UI thread would, and answers
-''' the modal dialogs the code opens: message boxes are recorded and closed; file dialogs take the
-''' names queued in Files.
+''' the modal dialogs the code opens: message boxes are recorded and closed; file and folder
+''' dialogs take the names queued in Files, or are cancelled.
 ''' </summary>
 Public Module UI
     Private ReadOnly Work As New Concurrent.BlockingCollection(Of Action)
@@ -75,6 +75,15 @@ Public Module UI
         Const Flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
         Dim Owner = F.GetType().GetField("owner", Flags).GetValue(F)
         Dim T = GetType(FileDialog)
+        If TypeOf Owner Is FolderBrowserDialog Then
+            If Files.Count = 0 Then
+                F.DialogResult = DialogResult.Cancel
+            Else
+                GetType(FolderBrowserDialog).GetField("selectedPath", Flags).SetValue(Owner, Files.Dequeue())
+                F.DialogResult = DialogResult.OK
+            End If
+            Exit Sub
+        End If
         If Not TypeOf Owner Is FileDialog Then Exit Sub
         If Files.Count = 0 Then
             T.GetMethod("OnClickCancelButton", Flags).Invoke(Owner, {Nothing, EventArgs.Empty})
