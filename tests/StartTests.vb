@@ -4,6 +4,7 @@ Public Class StartTests
     <Fact>
     Public Sub MainWindowOpensAndKeepsItsBoundsInTheConfig()
         UI.Run(Sub()
+                   Prog.Forms.fMain.Close()
                    Prog.Start()
                    Dim F = Prog.Forms.fMain
                    Assert.Equal(F.PlateSolveName, F.Text)

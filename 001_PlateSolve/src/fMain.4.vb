@@ -354,7 +354,11 @@ Partial Public Class fMain
         pc = Process.GetCurrentProcess
 
         Put("")
-        Put("Min Working Set " & CStr(CDbl(pc.MinWorkingSet)))
+        ' Mono has no working-set limits on Linux and throws here.
+        Try
+            Put("Min Working Set " & CStr(CDbl(pc.MinWorkingSet)))
+        Catch ex As System.ComponentModel.Win32Exception
+        End Try
         Put("Non-paged Memory Size " & CStr(CDbl(pc.NonpagedSystemMemorySize64)))
         Put("Paged Memory Size " & CStr(CDbl(pc.PagedMemorySize64)))
         Put("Paged System Memory Size " & CStr(CDbl(pc.PagedSystemMemorySize64)))

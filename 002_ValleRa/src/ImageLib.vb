@@ -225,6 +225,8 @@ Public Class ImageLib
         Dim i As Integer, j As Integer, k As Integer
         LoadImage = LoadImageToByteArray(FullFileName, ByteArray, NumBytes, Width, Height, Stride)
         If LoadImage Then
+            ' No FITS pixel format, so a BITPIX left from an earlier image does not fix the histogram range.
+            Im.BitsPerPix = 0
             ' A row with no padding and one byte per pixel is taken as an 8-bit monochrome image.
             ' Every other layout goes to the colour branch.
             If Stride = Width Then
@@ -262,7 +264,8 @@ Public Class ImageLib
                     Im.NAxis = 3
                     For i = 0 To Width - 1
                         For j = 0 To Height - 1
-                            k = 3 * i + j * Stride
+                            ' 3 bytes a pixel for 24-bit images, 4 for 32-bit ones.
+                            k = (Stride \ Width) * i + j * Stride
                             'Reverse color sequence because GDI has the sequence in images reversly in arrays compared to other image processing system.
                             Im.DataMP(i, j, 2) = ByteArray(k)
                             Im.DataMP(i, j, 1) = ByteArray(k + 1)
