@@ -1272,11 +1272,13 @@ Public Class ImageLib
                 Next
                 If Not GetFITSParms(Im, ErrorStr) Then
                     If ShowMessageBox Then MsgBox("An error occurred reading one of the FITS parameters. Unable to open image: " & ErrorStr)
+                    fs.Close()
                     Return False
                 End If
 
                 If Not Im.Simple Then
                     If ShowMessageBox Then MsgBox("Simple = false")
+                    fs.Close()
                     Return False
                 End If
 
@@ -1284,6 +1286,7 @@ Public Class ImageLib
                 ' rejected before any allocation.
                 If Im.BitsPerPix <> 8 And Im.BitsPerPix <> 16 And Im.BitsPerPix <> -32 And Im.BitsPerPix <> 32 Then
                     If ShowMessageBox Then MsgBox("BitsPerPix = " & Im.BitsPerPix & " is not supported")
+                    fs.Close()
                     Return False
                 End If
 
