@@ -12,6 +12,11 @@ Public Class fCombine
     ''' </summary>
     Private FullFileName(MaxFiles) As String
     Public Im(MaxFiles) As ValleRa.ImageLib.ImageType
+    ''' <summary>
+    ''' True while CombineImages runs: Im(0 To NumFiles - 1) already hold the images, so no file is
+    ''' opened.
+    ''' </summary>
+    Private Preloaded As Boolean
 
     Private Sub cmdSelectImages_Click(sender As Object, e As EventArgs) Handles cmdSelectImages.Click
         CombineOFD.Multiselect = True
@@ -60,13 +65,13 @@ Public Class fCombine
         Dim j As Integer = 0
         ' Only the first NumFiles names are used, which enforces the cap set at selection time.
         For j = 0 To NumFiles - 1
-            FullFileName(j) = CombineOFD.FileNames(j)
+            If Not Preloaded Then FullFileName(j) = CombineOFD.FileNames(j)
         Next
 
         lblStatus.Text = "Opening file 1"
         lblStatus.ForeColor = Color.DarkRed
         Application.DoEvents()
-        If OpenAnyImageType(FullFileName(0), Im(0)) Then
+        If Preloaded OrElse OpenAnyImageType(FullFileName(0), Im(0)) Then
             Dim N1 As Integer = Im(0).N1
             Dim N2 As Integer = Im(0).N2
             Dim Sum, Wgt, v As Double
@@ -83,7 +88,7 @@ Public Class fCombine
                 lblStatus.Text = "Opening file " & J + 1
                 lblStatus.ForeColor = Color.DarkRed
                 Application.DoEvents()
-                Dim Opened As Boolean = OpenAnyImageType(FullFileName(J), Im(J))
+                Dim Opened As Boolean = Preloaded OrElse OpenAnyImageType(FullFileName(J), Im(J))
                 N3 = Im(J).N3
                 If Im(J).NAxis < 3 Then N3 = 1
                 ' A file that fails to open ends the combine with no message and no result shown.
@@ -406,6 +411,24 @@ Public Class fCombine
 
 Getout:
     End Sub
+    ''' <summary>
+    ''' Combines the N images a caller has placed in Im(0 To N - 1), all of one size, by sigma clipping
+    ''' at Sigma, or at the default for N files when Sigma is 0, into slot 0 of fMain, as the Combine
+    ''' button does. fAlignCombineTable hands on its registered images this way.
+    ''' </summary>
+    Public Sub CombineImages(ByVal N As Integer, ByVal Sigma As Double)
+        Dim SavedNumFiles As Integer = NumFiles
+        NumFiles = N
+        PutSigma()
+        If Sigma > 0 Then txtSigma.Text = Sigma
+        rbSigma.Checked = True
+        Preloaded = True
+        cmdCombine_Click(Nothing, Nothing)
+        Preloaded = False
+        ' The count of the files chosen in this form stays for its own Combine button.
+        NumFiles = SavedNumFiles
+    End Sub
+
     ''' <summary>
     ''' Sets a default clip level that shrinks with the file count. Twelve or more files, and also
     ''' exactly two, keep 2.5. With n samples no value can lie more than sqrt(n - 1) sigma from the
