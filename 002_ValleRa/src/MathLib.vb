@@ -1595,6 +1595,49 @@ Label6:
 		BipolySurface = Sum
 	End Function
 	Public Shared Function FitBiPolyTrajectory(ByVal P() As TrajPointType, ByVal NumP As Integer, ByVal Degree As Integer, ByRef Ax() As Double, ByRef Ay() As Double, ByRef FitErr As Double, ByRef MedianSEMP As Double, ByRef TrajLength As Double) As Boolean
+		' Weighted least-squares fit of X and Y, each a polynomial of the given degree in
+		' dT = JD - P(0).JD, so that CalcTrajPoint(Ax, Ay, Degree, dT, X, Y) evaluates it. The
+		' weight of a point is 1 / SEMP^2. The points need not be in time order. FitErr is the RMS
+		' distance of the points from the fit, MedianSEMP the median SEMP and TrajLength the length
+		' of the fitted path from the earliest to the latest point.
+		Dim MatX(Degree + 1, Degree + 1), MatY(Degree + 1, Degree + 1) As Double
+		Dim Bx(Degree + 1), By(Degree + 1), S(NumP) As Double
+		Dim I, J, K As Integer
+		Dim W, dT, T0, T1, X, Y, X0, Y0, Sum As Double
+		If NumP <= Degree Then Return False
+		For I = 0 To NumP - 1
+			dT = P(I).JD - P(0).JD
+			W = 1.0# / P(I).SEMP ^ 2
+			For J = 0 To Degree
+				Bx(J + 1) += W * P(I).X * dT ^ J
+				By(J + 1) += W * P(I).Y * dT ^ J
+				For K = 0 To Degree
+					MatX(J + 1, K + 1) += W * dT ^ (J + K)
+					MatY(J + 1, K + 1) += W * dT ^ (J + K)
+				Next K
+			Next J
+			T0 = Min(T0, dT) : T1 = Max(T1, dT)
+			S(I) = P(I).SEMP
+		Next I
+		FitBiPolyTrajectory = MatrixInversion(MatX, Bx, Degree + 1) And MatrixInversion(MatY, By, Degree + 1)
+		For J = 0 To Degree
+			Ax(J) = Bx(J + 1)
+			Ay(J) = By(J + 1)
+		Next J
+		For I = 0 To NumP - 1
+			CalcTrajPoint(Ax, Ay, Degree, P(I).JD - P(0).JD, X, Y)
+			Sum += (P(I).X - X) ^ 2 + (P(I).Y - Y) ^ 2
+		Next I
+		FitErr = Sqrt(Sum / NumP)
+		MedianSEMP = Median(S, NumP)
+		' The path is summed over 100 equal steps in time.
+		TrajLength = 0.0#
+		CalcTrajPoint(Ax, Ay, Degree, T0, X0, Y0)
+		For I = 1 To 100
+			CalcTrajPoint(Ax, Ay, Degree, T0 + (T1 - T0) * I / 100, X, Y)
+			TrajLength += Sqrt((X - X0) ^ 2 + (Y - Y0) ^ 2)
+			X0 = X : Y0 = Y
+		Next I
 	End Function
 	Public Shared Function BiPolyFit(ByVal X() As Double, ByVal Y() As Double, ByVal Z() As Double, ByVal N As Integer, ByRef C() As Double, ByVal NC As Integer) As Double
 		' Least-squares fit of Z over points 0..N-1 to the bipolynomial terms 0..NC, so that
