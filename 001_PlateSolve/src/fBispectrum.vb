@@ -191,7 +191,166 @@ Public Class fBispectrum
     Private Sub fMasterDark_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         IsLoaded = True
     End Sub
+    ''' <summary>
+    ''' Bispectrum (speckle masking) reconstruction of a cube. Each plane is transformed on an
+    ''' NP x NP grid (NP = 2^M) with the zero frequency at H = NP/2, and a frequency (j, i) sits at
+    ''' index (H - j, H - i) as in SpeckleLib. The power spectrum is averaged, and the bispectrum
+    ''' F(u)F(v)F*(u+v) is summed for u = (j, i) with |j|, i &lt;= Kmax (txtN) and v = (l, k) with
+    ''' |l|, |k| &lt;= dKmax (txtM), in the SpeckleLib layout (j+Kmax, i+Kmax, l+dKmax, k+dKmax).
+    ''' The phases are then found from zero phase (InitPhasor) by sweeps outward from the centre,
+    ''' each phasor taking the bispectrum-weighted sum over its pairs u + v, until no phasor moves
+    ''' by more than 1e-6 or txtMaxIter sweeps. Zero frequency and the two unit frequencies keep
+    ''' phase 0, which places the object near the centre of ImProc. ImProc is the NP x NP image
+    ''' (magnitude) of the averaged modulus with these phases, within |j|, |i| &lt;= Kmax. There is
+    ''' no reference star here, so the modulus and phases are not compensated.
+    ''' </summary>
     Private Sub ProcessCube(ByRef Im As ImageLib.ImageType, ByRef ImProc As ImageLib.ImageType)
+        Dim Kmax, dKmax, MaxIter, M, NP, H, N3 As Integer
+        Dim I, J, K, L, P, Q, Iter As Integer
+        Dim F(,), Phasor(,), BS(,,,), U, V, B, S As MathLib.Vect2
+        Dim PS(,), Data(,) As Double
+        Dim Known(,) As Boolean
+        Dim A, C, Change, Pix, DataMin, DataMax As Double
+
+        Kmax = CInt(txtN.Text)
+        dKmax = CInt(txtM.Text)
+        MaxIter = CInt(txtMaxIter.Text)
+        N3 = Im.N3
+        M = ComplexLib.GetM(Math.Max(Im.N1, Im.N2))
+        NP = 2 ^ M
+        H = NP / 2
+        ' u and u + v must stay on the grid.
+        Kmax = Math.Min(Kmax, H - dKmax - 1)
+        ReDim PS(NP, NP), BS(2 * Kmax + 1, 2 * Kmax + 1, 2 * dKmax + 1, 2 * dKmax + 1)
+
+        For P = 0 To N3 - 1
+            If KillProcess Then Exit Sub
+            lblStatus2.Text = "Processing image number " & CStr(P + 1) & " of " & CStr(N3)
+            Application.DoEvents()
+            ReDim F(NP, NP)
+            For I = 0 To Im.N1 - 1
+                For J = 0 To Im.N2 - 1
+                    F(I, J).X = Im.DataMP(I, J, P)
+                Next
+            Next
+            ComplexLib.CFFT2D(True, M, F)
+            ComplexLib.ReOrder(M, F)
+            For I = 0 To NP - 1
+                For J = 0 To NP - 1
+                    PS(I, J) += (F(I, J).X ^ 2 + F(I, J).Y ^ 2) / N3
+                Next
+            Next
+            For J = -Kmax To Kmax
+                For I = 0 To Kmax
+                    U = F(H - J, H - I)
+                    For L = -dKmax To dKmax
+                        For K = -dKmax To dKmax
+                            V = F(H - L, H - K)
+                            B = F(H - (J + L), H - (I + K))
+                            ' U * V * conjugate(B)
+                            A = U.X * V.X - U.Y * V.Y
+                            C = U.X * V.Y + U.Y * V.X
+                            BS(J + Kmax, I + Kmax, L + dKmax, K + dKmax).X += A * B.X + C * B.Y
+                            BS(J + Kmax, I + Kmax, L + dKmax, K + dKmax).Y += C * B.X - A * B.Y
+                        Next
+                    Next
+                Next
+            Next
+        Next
+
+        ' Known marks the phasors already found; the first sweep uses only those, so that it is the
+        ' recursive solution from the centre out, and later sweeps refine it.
+        SpeckleLib.InitPhasor(NP, Phasor)
+        ReDim Known(NP, NP)
+        Known(H, H) = True
+        Known(H - 1, H) = True : Known(H + 1, H) = True : Known(H, H - 1) = True : Known(H, H + 1) = True
+        For Iter = 1 To MaxIter
+            If KillProcess Then Exit Sub
+            lblStatus2.Text = "Phase iteration " & CStr(Iter)
+            Application.DoEvents()
+            Change = 0
+            ' Ring R holds the frequencies (J, I) with Max(|J|, I) = R, taken in the half plane I > 0
+            ' or I = 0, J > 0; the other half is the conjugate.
+            For R As Integer = 1 To Kmax
+                For I = 0 To R
+                    For J = -R To R
+                        If Math.Max(Math.Abs(J), I) <> R Or (I = 0 And J <= 0) Then Continue For
+                        If (J = 1 And I = 0) Or (J = 0 And I = 1) Then Continue For
+                        S.X = 0 : S.Y = 0
+                        For L = -dKmax To dKmax
+                            For K = -dKmax To dKmax
+                                P = J - L
+                                Q = I - K
+                                If (L = 0 And K = 0) Or (P = 0 And Q = 0) Then Continue For
+                                If Math.Abs(P) > Kmax Or Math.Abs(Q) > Kmax Then Continue For
+                                If Not (Known(H - P, H - Q) And Known(H - L, H - K)) Then Continue For
+                                ' B(u, v) with u = (P, Q); for Q < 0 it is the conjugate of B(-u, -v).
+                                If Q >= 0 Then
+                                    B = BS(P + Kmax, Q + Kmax, L + dKmax, K + dKmax)
+                                Else
+                                    B = BS(-P + Kmax, -Q + Kmax, -L + dKmax, -K + dKmax)
+                                    B.Y = -B.Y
+                                End If
+                                U = Phasor(H - P, H - Q)
+                                V = Phasor(H - L, H - K)
+                                ' U * V * conjugate(B)
+                                A = U.X * V.X - U.Y * V.Y
+                                C = U.X * V.Y + U.Y * V.X
+                                S.X += A * B.X + C * B.Y
+                                S.Y += C * B.X - A * B.Y
+                            Next
+                        Next
+                        A = Math.Sqrt(S.X ^ 2 + S.Y ^ 2)
+                        If A > 0 Then
+                            S.X /= A : S.Y /= A
+                            Change = Math.Max(Change, Math.Abs(S.X - Phasor(H - J, H - I).X) + Math.Abs(S.Y - Phasor(H - J, H - I).Y))
+                            Phasor(H - J, H - I) = S
+                            Phasor(H + J, H + I).X = S.X
+                            Phasor(H + J, H + I).Y = -S.Y
+                            Known(H - J, H - I) = True
+                            Known(H + J, H + I) = True
+                        End If
+                    Next
+                Next
+            Next
+            If Change < 0.000001 Then Exit For
+        Next
+
+        ReDim F(NP, NP)
+        For J = -Kmax To Kmax
+            For I = -Kmax To Kmax
+                A = Math.Sqrt(PS(H - J, H - I))
+                F(H - J, H - I).X = A * Phasor(H - J, H - I).X
+                F(H - J, H - I).Y = A * Phasor(H - J, H - I).Y
+            Next
+        Next
+        ComplexLib.ReOrder(M, F)
+        ComplexLib.CFFT2D(False, M, F)
+        ComplexLib.ReOrder(M, F)
+        ComplexLib.Magnitude(M, F, Data)
+
+        ReDim ImProc.Data(NP - 1, NP - 1)
+        DataMin = 1.0E+30
+        DataMax = -1.0E+30
+        For I = 0 To NP - 1
+            For J = 0 To NP - 1
+                Pix = Data(I, J)
+                ImProc.Data(I, J) = Pix
+                DataMin = Math.Min(DataMin, Pix)
+                DataMax = Math.Max(DataMax, Pix)
+            Next
+        Next
+        lblStatus2.Text = "Ready..."
+        ImProc.DataMin = DataMin
+        ImProc.DataMax = DataMax
+        ImProc.N1 = NP
+        ImProc.N2 = NP
+        ImProc.N3 = 1
+        ImProc.Simple = True
+        ImProc.BitsPerPix = -32
+        ImProc.NAxis = 2
+        ImProc.BZero = 0.0
+        ImProc.BScale = 1.0
     End Sub
 
 End Class
