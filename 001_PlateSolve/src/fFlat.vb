@@ -322,7 +322,7 @@ Public Class fFlat
                 OutName = GetFileNameNoExtension(ShortName) & Suffix & Ext
 
                 If chkNewFolder.Checked Then
-                    OutName = lblFolder.Text & "\" & OutName
+                    OutName = TargetFolder & "\" & OutName
                 Else
                     OutName = GetDirectory(ShortName) & "\" & OutName
                 End If
