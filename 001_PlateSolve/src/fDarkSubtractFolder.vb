@@ -271,7 +271,7 @@ Public Class fDarkSubtractFolder
             DName = DName & Suffix & ".fit"
             DName = OutDir & DName
 
-            fMain.Put("DarkSub: Image:" & N & "  Val(1000,1000) = " & Image.Data(1000, 1000) & " DarkVal(1000,1000) = " & DarImage.Data(1000, 1000))
+            fMain.Put("DarkSub: Image:" & N & "  Val(N1/2,N2/2) = " & Image.Data(Image.N1 \ 2, Image.N2 \ 2) & " DarkVal(N1/2,N2/2) = " & DarImage.Data(Image.N1 \ 2, Image.N2 \ 2))
             lblStatus.Text = "Dark Subtracting Image " & N + 1
             lblStatus.ForeColor = Color.DarkRed
             Application.DoEvents()
