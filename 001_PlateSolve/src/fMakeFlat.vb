@@ -324,6 +324,7 @@ Finish:
         fMain.ImageData(0).N3 = 1
         fMain.ImageData(0).BZero = 0.0#
         fMain.ImageData(0).BScale = 1.0#
+        CreateHeaderFromData(fMain.ImageData(0))
         MinMax(fMain.ImageData(0))
         ' The histogram limits are cleared so the auto-level step recomputes them from this image.
         fMain.ImageData(0).HistogramMin = 0.0#
