@@ -413,6 +413,7 @@ Partial Class fFocusRun
         Me.Controls.Add(Me.lblStatus)
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.Name = "fFocusRun"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
         Me.Text = "Focus Analysis"
         Me.GroupBox3.ResumeLayout(False)
         CType(Me.picGraph, System.ComponentModel.ISupportInitialize).EndInit()

@@ -30,7 +30,7 @@ Public Class fFocusRun
     Private Px, Py As Double
 
     Private Diam(15, 3, 3) As Double          ' RMS spot diameter for 3 x 3 grid on focal plane
-    Private DiamFull(15) As Double            ' RMS spot diameter for full image
+    Protected DiamFull(15) As Double          ' RMS spot diameter for full image
     Private RelPos(15) As Double              ' Relative focus position [adjust to best focus pos]
     Private NumStars(15, 3, 3) As Integer     ' Number of stars found from each zone & image
     Private NumStarsFull(15) As Integer       ' Number of stars found from entire image
@@ -159,6 +159,9 @@ Public Class fFocusRun
 
         ' Read all the images
         OpenImages()
+        ' The table is drawn only once 4 or more images are chosen, and a failed read closes the
+        ' form, so nothing is measured after a cancel, too few images or a failed read.
+        If IsDisposed Or NumRows < 4 Then Exit Sub
 
         ' Make sure all images are initially used
         For i = 0 To fMain.NumImages - 1
