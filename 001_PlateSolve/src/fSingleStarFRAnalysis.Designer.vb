@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class fSingleStarFRAnalysis
-    Inherits System.Windows.Forms.Form
+    Inherits fFocusRun
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -26,9 +26,6 @@ Partial Class fSingleStarFRAnalysis
         '
         'fSingleStarFRAnalysis
         '
-        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
-        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(400, 300)
         Me.Name = "fSingleStarFRAnalysis"
         Me.Text = "Single Star Focus Run Analysis"
         Me.ResumeLayout(False)
