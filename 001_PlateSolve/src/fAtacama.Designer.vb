@@ -30,6 +30,7 @@ Partial Class fAtacama
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(300, 200)
         Me.Name = "fAtacama"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
         Me.Text = "Image Analysis"
         Me.ResumeLayout(False)
         Me.PerformLayout()
