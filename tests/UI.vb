@@ -57,18 +57,30 @@ Public Module UI
     End Sub
 
     Private Sub AnswerDialogs(sender As Object, e As EventArgs)
+        ' Only dialogs on screen are answered, each once, and after this tick has returned, so that a
+        ' dialog the answer opens in turn is answered by a later tick.
         For Each F As Form In Application.OpenForms.Cast(Of Form).ToList()
             Dim Name = F.GetType().FullName
+            If Not F.Visible OrElse Answering.Contains(F) Then Continue For
             If Name.EndsWith("MessageBoxForm") Then
-                Dim Fld = F.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                Messages.Add(If(Fld IsNot Nothing, CStr(Fld.GetValue(F)), F.Text))
-                F.DialogResult = DialogResult.OK
-                F.Close()
+                Answering.Add(F)
+                F.BeginInvoke(Sub()
+                                  Dim Fld = F.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                  Messages.Add(If(Fld IsNot Nothing, CStr(Fld.GetValue(F)), F.Text))
+                                  Answering.Remove(F)
+                                  F.DialogResult = DialogResult.OK
+                                  F.Close()
+                              End Sub)
             ElseIf Name.EndsWith("DialogForm") Then
-                AnswerFileDialog(F)
+                Answering.Add(F)
+                F.BeginInvoke(Sub()
+                                  Answering.Remove(F)
+                                  AnswerFileDialog(F)
+                              End Sub)
             End If
         Next
     End Sub
+    Private ReadOnly Answering As New HashSet(Of Form)
 
     ' A file dialog takes the next queued name (several names as "a" "b"), or is cancelled.
     Private Sub AnswerFileDialog(F As Form)
