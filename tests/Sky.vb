@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Synthetic test data in the code's own on-disk layout: a UCAC4 catalog (180 zone files, the
-''' column-major Index.UC4, the Mag14 subset), an Orca file pair, a Gaia DR2 UD catalog of the same
+''' column-major Index.UC4, the Mag14 subset), Orca pattern files, a Gaia DR2 UD catalog of the same
 ''' stars (1800 band files and the index the library builds), and FITS images rendered from it.
 ''' </summary>
 Public Module Sky
@@ -114,18 +114,53 @@ Public Module Sky
         Return GaiaDR2.MakeUDCatRecord(S)
     End Function
 
+    ''' <summary>
+    ''' Orca pattern files as the all-sky solve looks for them: for each pattern radius R = 90/Ndec
+    ''' degrees, the four brightest stars within 0.9 R (the circle MatchDistOrca takes around a search
+    ''' centre) of each point of a grid over the field, spaced R/4, made into a pattern by the
+    ''' library's own (Private) MakeOrca. Dist records are sorted by D0 and each star record has the
+    ''' index of its dist record. 0025 is the file VerifyCatalog asks for; 0300 (0.3 degrees) is the
+    ''' one InitialMatchAllSky takes first for a half-degree field.
+    ''' </summary>
     Private Sub WriteOrca(Dir As String)
         Directory.CreateDirectory(Dir)
-        Using W As New BinaryWriter(File.Create(Path.Combine(Dir, "DistOrca0025.orc")))
-            For Each D In {10000S, 20000S, 15000S, 25000S, 12000S}
-                W.Write(D)
+        UCAC4.UCAC4Dir = CatDir
+        Const D2R = Math.PI / 180
+        Dim Cat(5000) As UCAC4.UC4Type, NumCat As Integer, RA, Dec As Double, V As Boolean
+        UCAC4.MakeUC4Catalog(RADeg * D2R, DecDeg * D2R, 2 * D2R, 99999, Cat, NumCat, 5000)
+        UCAC4.SortUC4byMag(Cat, NumCat)
+        Dim MakeOrca = GetType(MatchLib).GetMethod("MakeOrca", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        Dim Proj As New Projection(True)
+        Proj.SetScreen(0, 0, 1)
+        For Each Ndec In {25, 300}
+            Dim R = 90.0 / Ndec, Quads As New Dictionary(Of String, MatchLib.OrcaType)
+            For Y = -1.2 To 1.2 Step R / 4
+                For X = -1.2 To 1.2 Step R / 4
+                    Dim DecC = (DecDeg + Y) * D2R, RAC = RADeg * D2R + X * D2R / Math.Cos(DecC)
+                    Proj.SetProjectionJ2000(RAC, DecC, 0)
+                    Dim P(3) As MathLib.Vect2, S(3) As Integer, K = 0
+                    For N = 0 To NumCat - 1
+                        UCAC4.UC4ToRad(Cat(N), 2000, RA, Dec)
+                        If MathLib.ArcLengthRADec(RA, Dec, RAC, DecC) > 0.9 * R * D2R Then Continue For
+                        P(K) = Proj.J2000ToScreen(RA, Dec, V) : S(K) = Cat(N).SeqNum : K += 1
+                        If K = 4 Then Exit For
+                    Next
+                    If K < 4 Then Continue For
+                    Dim O As MatchLib.OrcaType = MakeOrca.Invoke(Nothing, {P, S})
+                    Quads(O.S0 & " " & O.S1 & " " & O.S2 & " " & O.S3) = O
+                Next
             Next
-        End Using
-        Using W As New BinaryWriter(File.Create(Path.Combine(Dir, "StarOrca0025.orc")))
-            For S = 1 To 4
-                W.Write(S)
-            Next
-        End Using
+            Dim Name = Ndec.ToString("0000") & ".orc"
+            Using WD As New BinaryWriter(File.Create(Path.Combine(Dir, "DistOrca" & Name))),
+                  WS As New BinaryWriter(File.Create(Path.Combine(Dir, "StarOrca" & Name)))
+                For Each O In Quads.Values.OrderBy(Function(Q) Q.D0)
+                    WD.Write(O.D0) : WD.Write(O.D1) : WD.Write(O.D2) : WD.Write(O.D3) : WD.Write(O.D4)
+                    WS.Write(O.S0) : WS.Write(O.S1) : WS.Write(O.S2) : WS.Write(O.S3)
+                Next
+            End Using
+        Next
+        ' As Configure Catalog Directory does once the folder is chosen.
+        MatchLib.GetOrcaCatalogInfo()
     End Sub
 
     ''' <summary>Renders the synthetic field with the library's own generator and writes it as FITS.</summary>
