@@ -227,6 +227,8 @@ Partial Public Class fMain
             Else
                 MsgBox("Error: File not found: " & FN)
                 Me.Close()
+                ' The branches below would run on the closed form.
+                Exit Sub
             End If
 
         End If
