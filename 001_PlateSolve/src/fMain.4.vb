@@ -437,6 +437,8 @@ Partial Public Class fMain
         ' screen pixels of the click. The tolerance therefore does not change with zoom.
         dist = Math.Sqrt((MousePosDown.X - ColS) ^ 2 + (MousePosDown.Y - RowS) ^ 2)
         If dist < 9 Then IClickNearest = IndexOfClosest
+        ' The redraw labels the chosen catalog star with its number and magnitude.
+        DrawImage()
     End Sub
 
     Public Sub TransferParameters()

@@ -24,7 +24,7 @@ Partial Public Class fMain
     ''' rather than failing.
     ''' </summary>
     Public NumCatPlate As Integer
-    Public IClickNearest As Integer
+    Public IClickNearest As Integer = -1
 #End Region
 
 #Region "Variables Viewing an Image"
