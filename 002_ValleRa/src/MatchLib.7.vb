@@ -645,6 +645,9 @@ Partial Public Class MatchLib
 
         If NumMatch < 6 Then Return 0
 
+        ' FitFull3rdOrd takes the length of MatchList from PL.NumMatched.
+        PL.NumMatched = NumMatch
+
         Thirdord = False
         If NumMatch > 6 Then Thirdord = True
 
