@@ -289,6 +289,9 @@ Module mConfig
             .SpeckleInputDir = IO.Path.GetDirectoryName(Environment.SpecialFolder.MyDocuments)
             .SpeckleOutputDir = IO.Path.GetDirectoryName(Environment.SpecialFolder.MyDocuments)
             .PSDDir = IO.Path.GetDirectoryName(Environment.SpecialFolder.MyDocuments)
+            ' -1E+100 is the library's mark for no starting coordinate.
+            .PA_RACenRad = -1.0E+100
+            .PA_DecCenRad = -1.0E+100
         End With
     End Sub
 
