@@ -155,6 +155,7 @@ Public Class ProcessTests
                 UI.Files.Enqueue(Quoted(Names))
                 F.cmdSelectImages.PerformClick()
                 Assert.Equal("4", F.lblNum.Text)
+                F.rbAverage.Checked = True
                 F.cmdCombine.PerformClick()
                 AssertImage(Function(I, J) If(I = 5 And J = 5, 17.5, Ripple(I, J) * 10 + 1.5), Shown())
                 F.rbSigma.Checked = True
