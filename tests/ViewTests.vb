@@ -54,8 +54,10 @@ Public Class ViewTests
                    Assert.Equal("100,120", F.statusLocation.Text)
                    Assert.Equal(CStr(Math.Round(F.ImageData(0).Data(100, 120), 2)), F.statusValue.Text)
 
-                   ' A PNG: a white square on black.
-                   Dim Png = Path.Combine(Sky.CatDir, "square.png")
+                   ' A PNG: a white square on black, in a folder of its own: Mono's file dialogs
+                   ' deadlock making thumbnails in a folder that holds images.
+                   Dim Png = Path.Combine(Sky.CatDir, "png", "square.png")
+                   Directory.CreateDirectory(Path.GetDirectoryName(Png))
                    Using B As New Bitmap(40, 30)
                        Using G = Graphics.FromImage(B)
                            G.Clear(Color.Black)
