@@ -215,10 +215,9 @@ Public Class fAberrationAnalysis
     End Sub
 
     Private Function MaxOf(V(,) As Double) As Double
-        MaxOf = V(0, 0)
-        For Each x In V
-            If x > MaxOf Then MaxOf = x
-        Next x
+        Dim Min, Max As Double
+        MathLib.MinMax(V, B, Min, Max)
+        Return Max
     End Function
 
     Private Sub DrawBox(pic As PictureBox, V(,) As Double)
