@@ -95,9 +95,14 @@ Public Class PlateMatchTests
                    UI.Files.Enqueue(Out)
                    Prog.Forms.fMain.SaveImageWithWCSDataAsToolStripMenuItem.PerformClick()
                    Assert.True(ImageLib.ReadFITS(Out, Im, Nothing, True, 0))
-                   Assert.Equal({256.0, 256.0}, {Im.CRPIX1, Im.CRPIX2})
-                   ' Within 1.5 pixels: CRVAL is taken at pixel 255.5.
-                   Assert.InRange(OffCentre(Im.CRVAL1 * D2R, Im.CRVAL2 * D2R), 0, 5)
+                   ' A FITS reader's sky position of the 0-based pixel (100, 400), FITS pixel (101, 401), by
+                   ' the TAN projection, against the solution's own for that pixel: within 1", under 0.3 pixel.
+                   Dim Xi = (Im.CD1_1 * (101 - Im.CRPIX1) + Im.CD1_2 * (401 - Im.CRPIX2)) * D2R
+                   Dim Eta = (Im.CD2_1 * (101 - Im.CRPIX1) + Im.CD2_2 * (401 - Im.CRPIX2)) * D2R
+                   Dim D0 = Im.CRVAL2 * D2R, Den = Math.Cos(D0) - Eta * Math.Sin(D0), RA, Dec As Double
+                   MatchLib.TransformPlateToJ2000(Prog.Forms.fMain.Extracted(0).Xform, 100, 400, RA, Dec)
+                   Assert.InRange(MathLib.ArcLengthRADec(Im.CRVAL1 * D2R + Math.Atan2(Xi, Den), Math.Atan2(Math.Sin(D0) + Eta * Math.Cos(D0), Math.Sqrt(Xi * Xi + Den * Den)),
+                                                         RA, Dec) * MathLib.ASPerRad, 0, 1)
                    Assert.InRange(Math.Abs(Im.CDELT2) * 512, 0.498, 0.502)
                End Sub)
     End Sub

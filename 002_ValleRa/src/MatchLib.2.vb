@@ -531,8 +531,8 @@ Partial Public Class MatchLib
 
     WCS.CTYPE1 = "'RA---TAN'"
     WCS.CTYPE2 = "'DEC--TAN'"
-    WCS.CRPIX1 = Xform.Px / 2
-    WCS.CRPIX2 = Xform.Py / 2
+    WCS.CRPIX1 = (Xform.Px + 1) / 2
+    WCS.CRPIX2 = (Xform.Py + 1) / 2
     WCS.CRVAL1 = RadToDeg(TX)
     WCS.CRVAL2 = RadToDeg(TY)
 
