@@ -155,6 +155,23 @@ Public Class ViewTests
     End Sub
 
     <Fact>
+    Public Sub OpeningAnImageClosesTheHistogramAndMakesNoClosedWindow()
+        UI.Run(Sub()
+                   Prog.Open(Field())
+                   Prog.Mouse(F.cmdLevels, "MouseClick", 1, 1)
+                   Dim Hst = Prog.Forms.fHistogram
+                   Assert.True(Hst.Visible)
+                   Prog.Open(Field())
+                   Assert.True(Hst.IsDisposed)
+                   ' With them closed, no focus run, histogram or Atacama window is made (each holds a PlotLib).
+                   Dim Made = Function() New Object() {Prog.Forms.m_fFocusRun, Prog.Forms.m_fHistogram, Prog.Forms.m_fAtacama}
+                   Dim Before = Made()
+                   Prog.Open(Field())
+                   Assert.Equal(Before, Made())
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub HeaderSaveAndParameters()
         UI.Run(Sub()
                    Prog.Open(Field())

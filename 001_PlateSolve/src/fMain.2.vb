@@ -361,7 +361,7 @@ Partial Public Class fMain
     End Sub
 
     Private Sub OpenToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpenToolStripMenuItem.Click
-        fHistogram.Close()
+        If Application.OpenForms.OfType(Of fHistogram).Any Then fHistogram.Close()
         OpenCommand()
 
         Application.UseWaitCursor = False
@@ -421,9 +421,9 @@ Partial Public Class fMain
         GC.Collect()
         Application.DoEvents()
 
-        fFocusRun.Close()
-        fHistogram.Close()
-        fAtacama.Close()
+        If Application.OpenForms.OfType(Of fFocusRun).Any Then fFocusRun.Close()
+        If Application.OpenForms.OfType(Of fHistogram).Any Then fHistogram.Close()
+        If Application.OpenForms.OfType(Of fAtacama).Any Then fAtacama.Close()
 
         NumImages = 1
         cmdLevels.Enabled = True
