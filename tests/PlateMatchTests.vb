@@ -153,6 +153,35 @@ Public Class PlateMatchTests
     End Sub
 
     <Fact>
+    Public Sub RelativeAstrometryShowsTheSkyPositionAngleInBothOrientations()
+        UI.Run(Sub()
+                   For Each Mirrored In {False, True}
+                       ' Rotated 150 degrees, and stored bottom-up for the mirrored one.
+                       Dim Im = Sky.MakeImage("pm_rot.fits", Rotation:=-150 * D2R), D = CType(Im.Data.Clone(), Single(,))
+                       If Mirrored Then
+                           For I = 0 To 511 : For J = 0 To 511 : Im.Data(I, J) = D(I, 511 - J) : Next : Next
+                           ImageLib.WriteFITS(Im, Path.Combine(Sky.CatDir, "pm_rot.fits"))
+                       End If
+                       Solve(Path.Combine(Sky.CatDir, "pm_rot.fits"))
+                       Dim F = Prog.Forms.fMain, X, Y, R1, D1, R2, D2 As Double
+                       ' Right clicks set the reference and then the target, to its lower left.
+                       mDisplay.ImageToScreenCoords(330, 150, X, Y)
+                       Mouse(F.picMain, "OnMouseDown", MouseButtons.Right, X, Y)
+                       F.SetReferenceStarToolStripMenuItem.PerformClick()
+                       mDisplay.ImageToScreenCoords(200, 300, X, Y)
+                       Mouse(F.picMain, "OnMouseDown", MouseButtons.Right, X, Y)
+                       F.SetTargetLocationToolStripMenuItem.PerformClick()
+                       ' The position angle, north through east, from the two points' RA and Dec.
+                       MatchLib.TransformPlateToJ2000(F.Extracted(0).Xform, F.RefPos.X, F.RefPos.Y, R1, D1)
+                       MatchLib.TransformPlateToJ2000(F.Extracted(0).Xform, F.TargPos.X, F.TargPos.Y, R2, D2)
+                       Dim PA = Math.Atan2(Math.Sin(R2 - R1) * Math.Cos(D2), Math.Cos(D1) * Math.Sin(D2) - Math.Sin(D1) * Math.Cos(D2) * Math.Cos(R2 - R1)) / D2R
+                       Dim Shown = CDbl(Prog.Forms.fRelativeAstrometry.lblSkyOffset.Text.Split(">"c)(1).Trim(ChrW(176), " "c))
+                       Assert.Equal((PA + 360) Mod 360, Shown, 0)
+                   Next
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub FailuresAreReported()
         UI.Run(Sub()
                    Prog.Forms.fMain.Close()

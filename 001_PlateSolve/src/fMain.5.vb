@@ -602,10 +602,10 @@ Partial Public Class fMain
                 Scale = Extracted(ImageNum).Xform.Scale
                 'computed angle to east
                 If Extracted(ImageNum).Xform.Beta > 0.0 Then
-                    'image is mirrored
+                    'image is not mirrored
                     DeltaS = -(Theta + AngleS)
                 Else
-                    DeltaS = AngleS - (180.0 + Theta)
+                    DeltaS = (AngleS + Theta + 540.0) Mod 360.0
                 End If
                 ' Only one 360 is added, so a DeltaS below -360 would stay negative.
                 If DeltaS < 0.0 Then DeltaS += 360.0

@@ -51,7 +51,8 @@ Module mDisplay
 
     Public Sub DrawImage()
         Dim F As fMain = fMain
-        If F.picMain.Width <= 0 Or F.picMain.Height <= 0 Then Exit Sub
+        ' Under Mono an owned window can close after the main window; nothing is drawn then.
+        If F.grph Is Nothing OrElse F.picMain.Width <= 0 Or F.picMain.Height <= 0 Then Exit Sub
         RedrawCounter += 1
         If F.grph.picW <> F.picMain.Width Or F.grph.picH <> F.picMain.Height Then F.grph.Init()
 
