@@ -225,6 +225,20 @@ Public Class ProcessTests
                 F.cmdStart.PerformClick()
                 Dim P = Pixels(L)
                 AssertImage(Function(I, J) P(I, J) - 50 - Ripple(I, J), Pixels(Path.Combine(Folder, "DarkSubtracted", "dsf_D.fit")))
+                ' Only subfolders: each one's results go into DarkSubtracted/<its name>/.
+                Folder = Path.Combine(Dir, "dsf2")
+                If Directory.Exists(Folder) Then Directory.Delete(Folder, True)
+                For Each S In {"n1", "n2"}
+                    Directory.CreateDirectory(Path.Combine(Folder, S))
+                    File.Copy(L, Path.Combine(Folder, S, S & ".fit"), True)
+                Next
+                F.rbOnlySubfolders.Checked = True
+                UI.Files.Enqueue(Path.Combine(Folder, "Select Folder")) : F.cmdBrowseDir.PerformClick()
+                Assert.Equal("2", F.lblNumFiles.Text)
+                F.cmdStart.PerformClick()
+                For Each S In {"n1", "n2"}
+                    AssertImage(Function(I, J) P(I, J) - 50 - Ripple(I, J), Pixels(Path.Combine(Folder, "DarkSubtracted", S, S & "_D.fit")))
+                Next
             End Sub)
     End Sub
 

@@ -207,8 +207,7 @@ Public Class fDarkSubtractFolder
         If rbOnlySubfolders.Checked Then
             ' All files here share FolderName, so the first one gives the last path component.
             ParentDir = IO.Path.GetDirectoryName(FitsFiles(0))
-            ParentPos = InStrRev(ParentDir, "\")
-            ParentDir = Microsoft.VisualBasic.Right(ParentDir, ParentDir.Length - ParentPos)
+            ParentDir = IO.Path.GetFileName(ParentDir)
             OutDir = OutDir + ParentDir + "\"
         End If
 
