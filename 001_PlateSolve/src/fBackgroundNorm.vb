@@ -8,18 +8,14 @@ Public Class fBackgroundNorm
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
         Dim BG As ImageType
         Dim N1, N2, I, J As Integer
-        Dim Ave As Double
+        Dim Ave, Min, Max, RMS As Double
         Dim Im As ImageType = fMain.ImageData(fMain.ImageNum)
 
         Application.UseWaitCursor = True
         MakeBGModel(Im, BG, CInt(txtOrder.Text))
         N1 = Im.N1
         N2 = Im.N2
-        For I = 0 To N1 - 1
-            For J = 0 To N2 - 1
-                Ave += BG.Data(I, J) / (N1 * N2)
-            Next
-        Next
+        ImageStats(BG.Data, Min, Max, Ave, RMS)
         ' The result goes into a new array, so the pixels UndoImage shares stay as they were.
         Dim Data(N1 - 1, N2 - 1) As Single
         For I = 0 To N1 - 1

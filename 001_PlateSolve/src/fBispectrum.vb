@@ -210,7 +210,7 @@ Public Class fBispectrum
         Dim F(,), Phasor(,), BS(,,,), U, V, B, S As MathLib.Vect2
         Dim PS(,), Data(,) As Double
         Dim Known(,) As Boolean
-        Dim A, C, Change, Pix, DataMin, DataMax As Double
+        Dim A, C, Change As Double
 
         Kmax = CInt(txtN.Text)
         dKmax = CInt(txtM.Text)
@@ -330,21 +330,15 @@ Public Class fBispectrum
         ComplexLib.Magnitude(M, F, Data)
 
         ReDim ImProc.Data(NP - 1, NP - 1)
-        DataMin = 1.0E+30
-        DataMax = -1.0E+30
         For I = 0 To NP - 1
             For J = 0 To NP - 1
-                Pix = Data(I, J)
-                ImProc.Data(I, J) = Pix
-                DataMin = Math.Min(DataMin, Pix)
-                DataMax = Math.Max(DataMax, Pix)
+                ImProc.Data(I, J) = Data(I, J)
             Next
         Next
         lblStatus2.Text = "Ready..."
-        ImProc.DataMin = DataMin
-        ImProc.DataMax = DataMax
         ImProc.N1 = NP
         ImProc.N2 = NP
+        ImageLib.MinMax(ImProc)
         ImProc.N3 = 1
         ImProc.Simple = True
         ImProc.BitsPerPix = -32

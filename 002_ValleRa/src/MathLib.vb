@@ -1600,7 +1600,7 @@ Label6:
 		' weight of a point is 1 / SEMP^2. The points need not be in time order. FitErr is the RMS
 		' distance of the points from the fit, MedianSEMP the median SEMP and TrajLength the length
 		' of the fitted path from the earliest to the latest point.
-		Dim MatX(Degree + 1, Degree + 1), MatY(Degree + 1, Degree + 1) As Double
+		Dim MatX(Degree + 1, Degree + 1), MatY(,) As Double
 		Dim Bx(Degree + 1), By(Degree + 1), S(NumP) As Double
 		Dim I, J, K As Integer
 		Dim W, dT, T0, T1, X, Y, X0, Y0, Sum As Double
@@ -1613,12 +1613,13 @@ Label6:
 				By(J + 1) += W * P(I).Y * dT ^ J
 				For K = 0 To Degree
 					MatX(J + 1, K + 1) += W * dT ^ (J + K)
-					MatY(J + 1, K + 1) += W * dT ^ (J + K)
 				Next K
 			Next J
 			T0 = Min(T0, dT) : T1 = Max(T1, dT)
 			S(I) = P(I).SEMP
 		Next I
+		' X and Y share the matrix; MatrixInversion overwrites the one it is given.
+		MatY = CType(MatX.Clone(), Double(,))
 		FitBiPolyTrajectory = MatrixInversion(MatX, Bx, Degree + 1) And MatrixInversion(MatY, By, Degree + 1)
 		For J = 0 To Degree
 			Ax(J) = Bx(J + 1)
