@@ -24,14 +24,13 @@ Public Class PhotometryTests
         Dim SX, SY As Double
         ImageToScreenCoords(X, Y, SX, SY)
         Prog.Forms.fMain.MouseIsInside = True
-        GetType(Control).GetMethod("OnMouseMove", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Prog.Forms.fMain.picMain, {New MouseEventArgs(MouseButtons.None, 0, CInt(SX), CInt(SY), 0)})
+        Prog.Mouse(Prog.Forms.fMain.picMain, "MouseMove", SX, SY, MouseButtons.None)
     End Sub
 
     Private Shared Sub ClickPhotometryButton()
         Dim B = Prog.Forms.fMain.chkPhotometry
         B.Checked = Not B.Checked
-        GetType(Control).GetMethod("OnMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(B, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
-        UI.Pump()
+        Prog.Mouse(B, "MouseClick", 5, 5)
     End Sub
 
     <Fact>

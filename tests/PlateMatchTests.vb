@@ -47,11 +47,6 @@ Public Class PlateMatchTests
         Return MathLib.ArcLengthRADec(RA, Dec, Sky.RADeg * D2R, Sky.DecDeg * D2R) * MathLib.ASPerRad
     End Function
 
-    Private Sub Mouse(C As Control, Name As String, Button As MouseButtons, X As Double, Y As Double)
-        GetType(Control).GetMethod(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(
-            C, {New MouseEventArgs(Button, 1, CInt(X), CInt(Y), 0)})
-    End Sub
-
     <Fact>
     Public Sub PlateSolveShowsTheSolutionTheCursorCoordinatesAndOpensItsTools()
         UI.Run(Sub()
@@ -65,7 +60,7 @@ Public Class PlateMatchTests
 
                    Dim X, Y As Double
                    mDisplay.ImageToScreenCoords(256, 256, X, Y)
-                   Mouse(F.picMain, "OnMouseMove", MouseButtons.None, X, Y)
+                   Prog.Mouse(F.picMain, "MouseMove", X, Y, MouseButtons.None)
                    Assert.InRange(OffCentre(StringLib.StrToRARad(F.statusRA.Text.Substring(3)), StringLib.StrToDecRad(F.statusDec.Text.Substring(4))), 0, 10)
 
                    P.cmdShowMatchList.PerformClick()
@@ -140,11 +135,11 @@ Public Class PlateMatchTests
                    Dim F = Prog.Forms.fMain, X, Y As Double
                    ' A click on the catalog button checks it, and its MouseClick handler redraws.
                    F.chkCatalog.Checked = True
-                   Mouse(F.chkCatalog, "OnMouseClick", MouseButtons.Left, 0, 0)
+                   Prog.Mouse(F.chkCatalog, "MouseClick", 0, 0)
                    ' Catalog stars are drawn brightest first; a right click 2 pixels beside the first.
                    mDisplay.ImageToScreenCoords(F.CatPlate(0).X, F.CatPlate(0).Y, X, Y)
                    Assert.NotEqual(Drawing.Color.Red.ToArgb(), F.grph.GetPix(X + 10, Y).ToArgb())
-                   Mouse(F.picMain, "OnMouseDown", MouseButtons.Right, X + 2, Y)
+                   Prog.Mouse(F.picMain, "MouseDown", X + 2, Y, MouseButtons.Right)
                    F.NearestCatalogStarToolStripMenuItem.PerformClick()
                    Assert.Equal(0, F.IClickNearest)
                    ' It is ringed in red and labelled with its number and magnitude.
@@ -166,10 +161,10 @@ Public Class PlateMatchTests
                        Dim F = Prog.Forms.fMain, X, Y, R1, D1, R2, D2 As Double
                        ' Right clicks set the reference and then the target, to its lower left.
                        mDisplay.ImageToScreenCoords(330, 150, X, Y)
-                       Mouse(F.picMain, "OnMouseDown", MouseButtons.Right, X, Y)
+                       Prog.Mouse(F.picMain, "MouseDown", X, Y, MouseButtons.Right)
                        F.SetReferenceStarToolStripMenuItem.PerformClick()
                        mDisplay.ImageToScreenCoords(200, 300, X, Y)
-                       Mouse(F.picMain, "OnMouseDown", MouseButtons.Right, X, Y)
+                       Prog.Mouse(F.picMain, "MouseDown", X, Y, MouseButtons.Right)
                        F.SetTargetLocationToolStripMenuItem.PerformClick()
                        ' The position angle, north through east, from the two points' RA and Dec.
                        MatchLib.TransformPlateToJ2000(F.Extracted(0).Xform, F.RefPos.X, F.RefPos.Y, R1, D1)
