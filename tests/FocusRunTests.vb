@@ -16,12 +16,12 @@ Public Class FocusRunTests
     ' Starts the program and reveals the tools with a right click on the status bar's RA field.
     Private Sub StartWithTools()
         Prog.Start()
-        Click(Prog.Forms.fMain.statusRA, "OnMouseDown", New Windows.Forms.MouseEventArgs(Windows.Forms.MouseButtons.Right, 1, 0, 0, 0))
+        Prog.Mouse(Prog.Forms.fMain.statusRA, "MouseDown", 0, 0, Windows.Forms.MouseButtons.Right)
         UI.Messages.Clear()
     End Sub
 
-    Private Sub Click(C As Object, Optional Name As String = "OnClick", Optional E As EventArgs = Nothing)
-        C.GetType().GetMethod(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(C, {If(E, EventArgs.Empty)})
+    Private Sub Click(C As Object)
+        C.GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(C, {EventArgs.Empty})
     End Sub
 
     <Fact>

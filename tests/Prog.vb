@@ -29,10 +29,10 @@ Friend Module Prog
         UI.Pump()
     End Sub
 
-    ''' <summary>A mouse event on a control, as the user's mouse raises it (Kind: MouseClick, MouseDown, MouseMove, MouseUp, MouseWheel).</summary>
-    Public Sub Mouse(C As Windows.Forms.Control, Kind As String, X As Integer, Y As Integer,
+    ''' <summary>A mouse event on a control or tool strip item, as the user's mouse raises it (Kind: MouseClick, MouseDown, MouseMove, MouseUp, MouseWheel).</summary>
+    Public Sub Mouse(C As Object, Kind As String, X As Integer, Y As Integer,
                      Optional Button As Windows.Forms.MouseButtons = Windows.Forms.MouseButtons.Left, Optional Delta As Integer = 0)
-        GetType(Windows.Forms.Control).GetMethod("On" & Kind, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(C, {New Windows.Forms.MouseEventArgs(Button, 1, X, Y, Delta)})
+        C.GetType().GetMethod("On" & Kind, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(C, {New Windows.Forms.MouseEventArgs(Button, 1, X, Y, Delta)})
         UI.Pump()
     End Sub
 

@@ -238,7 +238,7 @@ Public Class ViewTests
                    Prog.Forms.fAbout.Close()
 
                    ' A right click on the RA field reveals the developer items.
-                   GetType(ToolStripItem).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(F.statusRA, {New MouseEventArgs(MouseButtons.Right, 1, 1, 1, 0)})
+                   Prog.Mouse(F.statusRA, "MouseDown", 1, 1, MouseButtons.Right)
                    Assert.True(F.TableToolStripMenuItem.Available)
                    F.TestToolStripMenuItem.PerformClick()
                    F.MemoryUsageToolStripMenuItem.PerformClick()
