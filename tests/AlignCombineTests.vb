@@ -18,7 +18,7 @@ Public Class AlignCombineTests
         Dim F = Prog.Forms.fAlignAndCombine
         UI.Files.Enqueue(Ref)
         F.cmdRefIm.PerformClick()
-        UI.Files.Enqueue(String.Join(" ", Images.Select(Function(N) """" & N & """")))
+        UI.Files.Enqueue(Quoted(Images))
         F.cmdSelectImages.PerformClick()
         For Each C In {F.chkDiam, F.chkElongation, F.chkRelFlux, F.chkMatched}
             C.Checked = False

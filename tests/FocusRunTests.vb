@@ -8,9 +8,9 @@ Public Class FocusRunTests
         For Each P In Positions
             Dim Name = Path.Combine(Sky.CatDir, "run_FOCUS" & P & ".fits")
             If Not File.Exists(Name) Then Sky.MakeImage(Path.GetFileName(Name), RMSDiam:=Math.Sqrt(2.5 ^ 2 + (0.02 * (P - 1400)) ^ 2))
-            L.Add("""" & Name & """")
+            L.Add(Name)
         Next
-        Return String.Join(" ", L)
+        Return Quoted(L.ToArray())
     End Function
 
     ' Starts the program and reveals the tools with a right click on the status bar's RA field.

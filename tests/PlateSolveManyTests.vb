@@ -22,10 +22,6 @@ Public Class PlateSolveManyTests
         Made = True
     End Sub
 
-    Private Shared Function Quoted(ParamArray Names() As String) As String
-        Return String.Join(" ", Names.Select(Function(N) """" & Path.Combine(Dir, N) & """"))
-    End Function
-
     Private Shared Function ArcSec(RA As Double, Dec As Double, RADeg As Double, DecDeg As Double) As Double
         Return MathLib.ArcLengthRADec(RA, Dec, RADeg * Math.PI / 180, DecDeg * Math.PI / 180) * MathLib.ASPerRad
     End Function
@@ -36,7 +32,7 @@ Public Class PlateSolveManyTests
                    MakeFolder()
                    Prog.Forms.fMain.PlateSolveDirectoryToolStripMenuItem.PerformClick()
                    Dim D = Prog.Forms.fPlateSolveDirectory
-                   UI.Files.Enqueue(Quoted("f1.fits", "f2.fits", "f3.fits"))
+                   UI.Files.Enqueue(Quoted({"f1.fits", "f2.fits", "f3.fits"}.Select(Function(Name) Path.Combine(Dir, Name)).ToArray()))
                    D.cmdSelectImages.PerformClick()
                    D.cmdStart.PerformClick()
                    Assert.Equal(3, D.ListBox1.Items.Count)
@@ -113,7 +109,7 @@ Public Class PlateSolveManyTests
                    MakeFolder()
                    Dim D = Prog.Forms.fPlateSolveDirectory
                    D.Show()
-                   UI.Files.Enqueue(Quoted("f1.fits", "f2.fits", "f3.fits"))
+                   UI.Files.Enqueue(Quoted({"f1.fits", "f2.fits", "f3.fits"}.Select(Function(Name) Path.Combine(Dir, Name)).ToArray()))
                    D.cmdSelectImages.PerformClick()
                    ' Stop is pressed while the second image is being extracted.
                    Dim N = 0

@@ -39,10 +39,6 @@ Public Class ProcessTests
         Return Prog.Forms.fMain.ImageData(Prog.Forms.fMain.ImageNum).Data
     End Function
 
-    Private Shared Function Quoted(ParamArray Names() As String) As String
-        Return String.Join(" ", Names.Select(Function(S) """" & S & """"))
-    End Function
-
     ' A small deterministic ripple, 0 to 22.
     Private Shared Function Ripple(I As Integer, J As Integer) As Double
         Return (I * 31 + J * 17) * 7 Mod 23

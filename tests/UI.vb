@@ -14,6 +14,11 @@ Public Module UI
     Public ReadOnly Messages As New List(Of String)
     Public ReadOnly Files As New Queue(Of String)
 
+    ''' <summary>Several file names as one answer for Files: "a" "b".</summary>
+    Public Function Quoted(ParamArray Names() As String) As String
+        Return String.Join(" ", Names.Select(Function(S) """" & S & """"))
+    End Function
+
     Public Sub Run(A As Action)
         SyncLock Work
             If Worker Is Nothing Then
