@@ -5,7 +5,7 @@ Public Class fAlignAndCombine
     Public RefFileName As String
     Public NumFiles As Integer
     ''' <summary>
-    ''' Holds up to 1001 names (indices 0 to 1000); only entries 0 to NumFiles - 1 belong to the
+    ''' Holds at least 1001 names (indices 0 to 1000, grown for a larger selection); only entries 0 to NumFiles - 1 belong to the
     ''' current selection.
     ''' </summary>
     Public ImageFileName(1000) As String
@@ -32,6 +32,9 @@ Public Class fAlignAndCombine
             ' Resetting the count makes a new selection replace the earlier list instead of adding
             ' to it; older names past NumFiles stay in the array but are ignored.
             NumFiles = 0
+            If OpenFileDialog2.FileNames.Length > ImageFileName.Length Then
+                ReDim Preserve ImageFileName(OpenFileDialog2.FileNames.Length - 1)
+            End If
             For Each Name As String In OpenFileDialog2.FileNames
                 ImageFileName(NumFiles) = Name
                 NumFiles += 1
@@ -42,6 +45,9 @@ Public Class fAlignAndCombine
             If RefFileName <> "" And NumFiles > 1 Then
                 cmdContinue.Enabled = True
                 cmdAutomatic.Enabled = True
+            Else
+                cmdContinue.Enabled = False
+                cmdAutomatic.Enabled = False
             End If
         End If
     End Sub
