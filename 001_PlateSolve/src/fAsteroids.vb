@@ -11,7 +11,7 @@ Public Class fAsteroids
     Private RefFileName As String ' Name of Reference Image
     Private NumFiles As Integer
     ''' <summary>
-    ''' At most 51 file names fit, and selecting more overruns this array.
+    ''' Holds 51 file names at first and is enlarged when a selection holds more.
     ''' </summary>
     Private ImageFileName(0 To 50) As String
     Public RefPlateList As PlateListType
@@ -35,6 +35,10 @@ Public Class fAsteroids
         If OpenFileDialog2.ShowDialog() = Windows.Forms.DialogResult.OK Then
             ' The count is reset so a new selection replaces the previous list.
             NumFiles = 0
+            Dim Count As Integer = OpenFileDialog2.FileNames.Length
+            If Count > ImageFileName.Length Then ReDim ImageFileName(0 To Count - 1)
+            If Count > PL.Length Then ReDim Preserve PL(0 To Count - 1)
+            If Count > AstIm.Length Then ReDim Preserve AstIm(0 To Count - 1)
             For Each S As String In OpenFileDialog2.FileNames
                 ImageFileName(NumFiles) = S
                 NumFiles += 1
@@ -197,6 +201,8 @@ Public Class fAsteroids
         PL.NumPlate = NumSkip + 1
 
         ' New determination of statistics of second moment of rms
+        X1 = 0.0R : X2 = 0.0R : X3 = 0.0R : X4 = 0.0R : X5 = 0.0R : X6 = 0.0R
+        Y1 = 0.0R : Y2 = 0.0R : Y3 = 0.0R : Y4 = 0.0R : Y5 = 0.0R
         For I = 0 To PL.NumPlate - 1
             SN = Math.Sqrt(PL.Plate(I).SNR)
             SN = 1.0R
@@ -320,6 +326,7 @@ Public Class fAsteroids
                 Put("Image: " & I + 1 & "  Ext = " & PL(I).NumPlate & "  Match = " & PL(I).NumMatched & "  Scale = " & Math.Round(PL(I).Xform.Alfa, 4) & "  Rot = " & Math.Round(PL(I).Xform.Rotation, 2) & "  FitErr = " & Math.Round(PL(I).FitError, 3) & "  BGN = " & Math.Round(PL(I).BGNoise, 2) & "  JD = " & AstIm(I).JD)
             Else
                 Put("Could not match image " & I + 1)
+                Continue For
             End If
 
             lblStatus2.Text = "Transforming to Reference Frame"
@@ -357,6 +364,7 @@ Public Class fAsteroids
             lblStatus1.Text = "Working on Image " & I + 1 & " of " & NumFiles
             Application.DoEvents()
 
+            If Not PL(I).IsMatched Then Continue For
             lblStatus2.Text = "Calculating Scaling"
             Application.DoEvents()
             FindScaling(SatLimit, AstIm(I), RefIm, FScale, FOffset)
