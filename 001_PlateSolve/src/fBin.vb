@@ -5,8 +5,11 @@ Public Class fBin
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim N As Integer
 
-        ' A zero bin size fails at the division in BinImage.
-        N = CInt(txtBinning.Text)
+        ' A bin size below one would fail in BinImage, so it is not accepted here.
+        If Not Integer.TryParse(txtBinning.Text, N) OrElse N < 1 Then
+            MsgBox("Bin size must be a whole number of at least 1.")
+            Exit Sub
+        End If
         BinImage(fMain.ImageData(0), N)
         DrawImage()
     End Sub
