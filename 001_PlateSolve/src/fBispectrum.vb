@@ -92,9 +92,9 @@ Public Class fBispectrum
         Dim Image As ImageLib.ImageType
         Dim ImageSum As ImageLib.ImageType
         Dim k, NumberToProcess, i As Integer
-        ' This is parsed even when all frames are chosen, so the box must hold a whole number in
-        ' both modes.
-        NumberToProcess = CInt(txtNumProc.Text)
+        ' This is parsed only when a frame count is chosen, so the box must hold a whole number in
+        ' that mode.
+        If rbAll.Checked = False Then NumberToProcess = CInt(txtNumProc.Text)
         ListBox1.Items.Clear()
         cmdStop.Select()
         KillProcess = False
@@ -190,6 +190,9 @@ Public Class fBispectrum
     End Sub
     Private Sub fMasterDark_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         IsLoaded = True
+    End Sub
+    Private Sub fBispectrum_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        RemoveHandler ImageLib.LoadInProgress, AddressOf LoadInProgress
     End Sub
     ''' <summary>
     ''' Bispectrum (speckle masking) reconstruction of a cube. Each plane is transformed on an
