@@ -57,8 +57,8 @@ Public Class fCalcAstrometricStatistics
     ''' </summary>
     Public FileNames(1000) As String
     ''' <summary>
-    ''' This array is indexed by (file, star). It holds at most 101 files and 5001 stars per file,
-    ''' although a single file can yield up to 10001.
+    ''' This array is indexed by (file, star). It is sized to the file count when Analyze runs and
+    ''' holds 5001 stars per file, although a single file can yield up to 10001.
     ''' </summary>
     Dim AllStars(100, 5000) As StarType
     Dim NumStars(100) As Integer
@@ -139,6 +139,9 @@ Public Class fCalcAstrometricStatistics
         Dim Line As String
 
         ListBox1.Items.Clear()
+        NumGaia = 0
+        ReDim AllStars(NumFiles - 1, 5000)
+        ReDim NumStars(NumFiles - 1)
         For Index = 0 To NumFiles - 1
             FN = FileNames(Index)
             ReadAstrometryCSV(FN, Stars, NumStars(Index), ImParms)
@@ -304,8 +307,8 @@ GotG:
         SEMPRMS = RadToDeg(SEMPVAve) * 3600.0 * 1000.0
         Put("NumUsed = " & AstsMatched & "  SEMPAve = " & Math.Round(SEMPAve, 2) & "  SEMPRMS = " & Math.Round(SEMPRMS, 2))
 
-        ' The first clipping loop leaves NCoeff equal to its final count, so if the count after
-        ' the refit happens to match it, this loop body does not run at all.
+        ' NCoeff is reset here so that at least one clipping pass runs after the refit.
+        NCoeff = -1
         Do While NCoeff <> AstsMatched
             NCoeff = AstsMatched
             ClipSEMP(RMSStats, Used, txtSigmaClip.Text)
