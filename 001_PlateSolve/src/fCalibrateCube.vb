@@ -270,11 +270,11 @@ Public Class fCalibrateCube
             OK = ReadFITS(os, Im, Nothing, True, 0)
             ' A size mismatch ends the whole batch, not just this cube. The status labels are left
             ' as they are.
-            If chkDark.Checked And (Not Im.N1 = DarkRecord.N1 Or Not Im.N2 = DarkRecord.N2) Then
+            If OK And chkDark.Checked And (Not Im.N1 = DarkRecord.N1 Or Not Im.N2 = DarkRecord.N2) Then
                 MsgBox("Image size and dark image size do not match")
                 Exit Sub
             End If
-            If chkFlat.Checked And (Not Im.N1 = FlatRecord.N1 Or Not Im.N2 = FlatRecord.N2) Then
+            If OK And chkFlat.Checked And (Not Im.N1 = FlatRecord.N1 Or Not Im.N2 = FlatRecord.N2) Then
                 MsgBox("Image size and flat image size do not match")
                 Exit Sub
             End If
@@ -423,11 +423,13 @@ Public Class fCalibrateCube
         ' The sentinels of +/-1E30 are replaced by the first pixel read.
         fmin = 1.0E+30
         fmax = -1.0E+30
-        For I1 = 0 To N1 - 1
-            For I2 = 0 To N2 - 1
-                v = Im.Data(I1, I2)
-                fmin = Math.Min(fmin, v)
-                fmax = Math.Max(fmax, v)
+        For I3 = 0 To N3 - 1
+            For I1 = 0 To N1 - 1
+                For I2 = 0 To N2 - 1
+                    v = Im.DataMP(I1, I2, I3)
+                    fmin = Math.Min(fmin, v)
+                    fmax = Math.Max(fmax, v)
+                Next
             Next
         Next
 
@@ -439,5 +441,10 @@ Public Class fCalibrateCube
 
     Private Sub fCalibrateCube_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
         IsLoaded = True
+    End Sub
+
+    Private Sub fCalibrateCube_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+        RemoveHandler ValleRa.ImageLib.LoadInProgress, AddressOf Me.LoadInProgress
+        RemoveHandler ValleRa.ImageLib.SaveInProgress, AddressOf Me.SaveInProgress
     End Sub
 End Class
