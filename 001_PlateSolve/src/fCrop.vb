@@ -22,13 +22,14 @@ Public Class fCrop
 
     Private Sub cmdCrop_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCrop.Click
 
-        Dim N1 As Integer = txtXsize.Text
-        Dim N2 As Integer = txtYsize.Text
-        Dim X0 As Integer = txtX0.Text
-        Dim Y0 As Integer = txtY0.Text
+        Dim N1, N2, X0, Y0 As Integer
+        If Not (Integer.TryParse(txtXsize.Text, N1) And Integer.TryParse(txtYsize.Text, N2) And Integer.TryParse(txtX0.Text, X0) And Integer.TryParse(txtY0.Text, Y0)) Then
+            MsgBox("Error: Enter whole numbers for the size and offset.")
+            Exit Sub
+        End If
 
         ' The region must fit: 256 + 512 needs a width of at least 768.
-        If (X0 + N1 > fMain.ImageData(fMain.ImageNum).N1 Or Y0 + N2 > fMain.ImageData(fMain.ImageNum).N2) Then
+        If (X0 < 0 Or Y0 < 0 Or N1 <= 0 Or N2 <= 0 Or X0 + N1 > fMain.ImageData(fMain.ImageNum).N1 Or Y0 + N2 > fMain.ImageData(fMain.ImageNum).N2) Then
             MsgBox("Error: The bounds of the original image is exceeded.")
             Exit Sub
         End If
