@@ -39,6 +39,10 @@ Public Class fDeconvolution
         End If
         MakeFilteredPlate(PlateList, Stars, NumStars, RMSAve)
         lblNumExtracted.Text = NumStars
+        If NumStars = 0 Then
+            GetPSF = False
+            Exit Function
+        End If
         ' The label shows 2·RMS as a diameter. The default target is 1.6·RMS, 80% of it. For
         ' example, RMS 2.5 shows 5 and suggests 4.
         lblRMSDiam.Text = Math.Round(2.0 * RMSAve, 2)
@@ -439,6 +443,7 @@ Public Class fDeconvolution
         ' the first.
         PruneStars(Star, NumStars, 2.5, RMSAve)
         Put("Num Stars= " & NumStars)
+        If NumStars = 0 Then Exit Sub
         PruneStars(Star, NumStars, 2.5, RMSAve)
         Put("Num Stars= " & NumStars)
     End Sub
@@ -499,6 +504,12 @@ Public Class fDeconvolution
 
     Private Sub fDeconvolution_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         IsLoaded = True
+    End Sub
+
+    Private Sub fDeconvolution_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        RemoveHandler FFTInProgress, AddressOf FFTProgressHandler
+        RemoveHandler ExtractionInProgress, AddressOf ExtractionHandler
+        RemoveHandler MatchInProgress, AddressOf MatchHandler
     End Sub
 
     ''' <summary>
