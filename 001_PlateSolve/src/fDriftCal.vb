@@ -25,7 +25,7 @@ Public Class fDriftCal
         Dim NumFiles, i, MaxImages As Integer
         Dim Dir As String
         Dim Im As ImageType
-        Dim OK As Boolean
+        Dim OK, HaveRef As Boolean
         Dim dumY, dumX, Flux, RMS As Double
         Dim FlatX(10), FlatY(10) As Double
         Kill = False
@@ -92,9 +92,9 @@ Public Class fDriftCal
                     Time(i) = i
                     TimeNotValid = True
                 Else
-                    ' Times are relative to the first image in the listing. A later file taken
+                    ' Times are relative to the first listed image with a readable time. A later file taken
                     ' earlier gets a negative time, and the default start time of 0 drops it.
-                    If i = 0 Then RefTime = Time(0)
+                    If Not HaveRef Then RefTime = Time(i) : HaveRef = True
                     Time(i) = Time(i) - RefTime
                 End If
                 lblTime.Text = CStr(Round(Time(i), 3))
@@ -106,6 +106,7 @@ Public Class fDriftCal
                 If i > 4 And i Mod 5 = 0 Then GraphAll()
             End If
         Next
+        GraphAll()
     End Sub
 
     Private Sub ExtractBrightest(ByVal Im As ImageType, ByRef Xcen As Double, ByRef Ycen As Double, ByRef Flux As Double, ByRef RMS As Double)
