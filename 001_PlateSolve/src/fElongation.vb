@@ -107,14 +107,16 @@ Public Class fElongation
         'Get the number of CSV files in this folder
         NumFiles = 0
         For Each SdrFileName As String In Directory.GetFiles(FolderName)
-            ' UCase makes the extension match case-insensitive. FileArray has 1001 slots.
+            ' UCase makes the extension match case-insensitive. FileArray grows as needed.
             If UCase(Path.GetExtension(SdrFileName)) = ".CSV" Then
+                If NumFiles > UBound(FileArray) Then ReDim Preserve FileArray(2 * NumFiles)
                 FileArray(NumFiles) = SdrFileName
                 NumFiles += 1
             End If
         Next
 
         Put("   Numfiles: " & NumFiles)
+        If NumFiles > UBound(ImParmsArray) Then ReDim Preserve ImParmsArray(NumFiles)
         If NumFiles <> 0 Then
             ' Takes the last folder name from the first file's path. Example: C:\Data\Night1\a.csv
             ' gives Night1, so the name is ImageFolder\Night1_Obs.CSV.
@@ -128,7 +130,7 @@ Public Class fElongation
                 Call ProcessCSV(FileName, Star, NumStars, ImParmsArray(N))
                 Put("File " & N & "  NumStars:" & NumStars)
                 ' Star(0) is the first matched star only when NumStars > 0.
-                Put(Star(0).Xcen & "  " & Star(0).Ycen & "  " & Star(0).AR & "  " & Star(0).Theta)
+                If NumStars > 0 Then Put(Star(0).Xcen & "  " & Star(0).Ycen & "  " & Star(0).AR & "  " & Star(0).Theta)
 
             Next N
 
