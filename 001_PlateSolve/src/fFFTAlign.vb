@@ -11,6 +11,7 @@ Public Class fFFTAlign
 
     Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles Button1.Click
 
+        If fMain.ImageNum < 0 Then Exit Sub
         ListBox1.Items.Clear()
         ' ProcessImage replaces the current image's pixels with the transform magnitude, which
         ' DrawImage then shows.
@@ -79,11 +80,11 @@ Public Class fFFTAlign
         Next
 
         M1Init = 0
-        For I = 1 To 10
+        For I = 1 To Math.Min(10, CInt(Mid) - 1)
             M1Init = M1Init + Si(I)
         Next
         Dim Sum As Double = 0
-        For I = 41 To 50
+        For I = 41 To Math.Min(50, CInt(Mid) - 1)
             Sum = Sum + Si(I)
         Next
 
@@ -91,8 +92,8 @@ Public Class fFFTAlign
 
         put("Ratio = " & Math.Round(Ratio, 6))
 
-        ' Si has Mid+1 entries, so this loop needs N of at least 200.
-        For I = 1 To 100
+        ' Si has Mid+1 entries, so this loop stops at Mid-1 when N is under 200.
+        For I = 1 To Math.Min(100, CInt(Mid) - 1)
             put(I & "   " & Math.Round(Math.Log10(Si(I)), 5))
         Next
 
