@@ -7,8 +7,15 @@ Public Class fFindUCAC4Star
     Dim SeqNum As Integer
     Private Sub cmdFind_Click(sender As System.Object, e As System.EventArgs) Handles cmdFind.Click
 
-        ' Implicit conversion: non-numeric text throws rather than showing Not Found.
-        SeqNum = txtSeqNum.Text
+        ' Empty or non-numeric text is reported as Not Found.
+        If Not Integer.TryParse(txtSeqNum.Text, SeqNum) Then
+            Xcen = 0
+            Ycen = 0
+            SeqNum = -1
+            lblCoords.Text = "Not Found"
+            Return
+        End If
+        If fMain.ImageNum < 0 Then Return
         Dim N As Integer = fMain.Extracted(fMain.ImageNum).NumPlate
 
         For I = 0 To N
