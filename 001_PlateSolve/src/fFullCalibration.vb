@@ -27,7 +27,8 @@ Public Class fFullCalibration
     End Sub
 
     Private Sub FormToConfig()
-        mConfig.Config.FCThreshold = CDbl(txtThreshold.Text)
+        Dim Value As Double
+        If Double.TryParse(txtThreshold.Text, Value) Then mConfig.Config.FCThreshold = Value
     End Sub
 
     ''' <summary>
@@ -44,7 +45,7 @@ Public Class fFullCalibration
         OpenFileDialog1.Title = "Select any file within the desired folder"
         OpenFileDialog1.CheckFileExists = False
         OpenFileDialog1.ValidateNames = False
-        OpenFileDialog1.ShowDialog()
+        If OpenFileDialog1.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Return StartDir
         ' Copy the directory...
         SelectDirectory = Path.GetDirectoryName(OpenFileDialog1.FileName)
 
@@ -197,9 +198,11 @@ Public Class fFullCalibration
                 Application.DoEvents()
                 Put("Reading:" & strFilter)
                 FNinput = strFile
-                ImageLib.ReadFITS(FNinput, FlatImages(NumFlats), Nothing, True, 0)
-
-                NumFlats = NumFlats + 1
+                If ImageLib.ReadFITS(FNinput, FlatImages(NumFlats), Nothing, True, 0) Then
+                    NumFlats = NumFlats + 1
+                Else
+                    Put("Unable to read " & strFilter)
+                End If
             End If
         Next
 
@@ -416,7 +419,7 @@ Public Class fFullCalibration
                         X1 = ImageInput(0).N1 : X2 = ImageInput(0).N2
                     End If
 
-                    absarraypos(IMGUNIT) = CInt(strExp)
+                    absarraypos(IMGUNIT) = 0
 
                     FilArray(IMGUNIT) = UCase(Trim(ImageInput(IMGUNIT).Filter))
                     arrayexp(IMGUNIT) = ImageInput(IMGUNIT).Exposure
