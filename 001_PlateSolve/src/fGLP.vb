@@ -8,7 +8,11 @@ Public Class fGLP
     Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles Button1.Click
         Dim Radius As Double
         Dim Cdata(1, 1) As MathLib.Vect2
-        Radius = CDbl(txtDiam.Text) / 2
+        If Not Double.TryParse(txtDiam.Text, Radius) OrElse Radius = 0 Then
+            lblstatus.Text = "Invalid diameter"
+            Exit Sub
+        End If
+        Radius = Radius / 2
 
         lblstatus.Text = "Creating Filter"
         ' Lets the label repaint before the long step.
