@@ -29,6 +29,7 @@ Public Class fGaiaLookUp
         Dim InputCSVData(50000, 5) As String
         ' The output file is created or overwritten before the input is read.
         Dim OutputCSVFile = New System.IO.StreamWriter(OutputFileName)
+        Try
         Dim Lpos As Integer
         Dim P As String
         Dim RadiusRad As Double
@@ -91,7 +92,9 @@ Public Class fGaiaLookUp
             Put(P)
             OutputCSVFile.WriteLine(P)
         Next
-        OutputCSVFile.Close()
+        Finally
+            OutputCSVFile.Close()
+        End Try
     End Sub
 
     Private Sub cmdOutputFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOutputFile.Click
