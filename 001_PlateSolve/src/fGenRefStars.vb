@@ -6,7 +6,7 @@ Public Class fGenRefStars
     Dim FolderFullPath As String
     Dim OnlyInThisFolder As Boolean
     ''' <summary>
-    ''' Holds at most 1001 paths, indices 0 to 1000; NumFolders counts the filled slots.
+    ''' Starts with room for 1001 paths and grows as needed; NumFolders counts the filled slots.
     ''' </summary>
     Dim SubFolderPath(1000) As String
     Dim NumFolders As Integer
@@ -47,7 +47,7 @@ Public Class fGenRefStars
             NumFolders = 1
             txtMaxFITS.Text = FileCnt
             ' With fewer than four image files, Start is not enabled.
-            If FileCnt < 4 Then Exit Sub
+            If FileCnt < 4 Then cmdStart.Enabled = False : Exit Sub
         Else
             'Search all sub-folders
             Dim MaxFITS As Integer = 0
@@ -64,6 +64,7 @@ Public Class fGenRefStars
                 Next
                 If FileCnt > 0 Then
                     MaxFITS = Math.Max(MaxFITS, FileCnt)
+                    If NumFolders > UBound(SubFolderPath) Then ReDim Preserve SubFolderPath(NumFolders * 2)
                     SubFolderPath(NumFolders) = SubFolder
                     NumFolders += 1
                 End If
