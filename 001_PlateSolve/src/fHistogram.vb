@@ -135,7 +135,7 @@ Public Class fHistogram
 
         ' Resize fires while the constructor is still sizing the form. Re-plotting waits until the
         ' form has been shown.
-        If IsLoaded Then
+        If IsLoaded AndAlso plt IsNot Nothing Then
             If fMain.ImageNum > -1 Then PlotHistogram(fMain.ImageData(fMain.ImageNum))
             ' The track is recomputed from the new width and the plot margins after every re-plot.
             Slider.Xmax = Me.Width - plt.RightMargin - 16
@@ -255,6 +255,7 @@ Public Class fHistogram
         If HaveBuffer Then bmp.Dispose()
         bmp = New Bitmap(PB.Width, PB.Height)
         grph = Graphics.FromImage(bmp)
+        HaveBuffer = True
         Dim X1, X2, Y1, X2a, Y2a, DP, Xmin, Xmax As Int32
         Dim VMin, V1, V2, W As Double
         Dim BelowFrame, ExceededFrame As Boolean
@@ -317,6 +318,8 @@ Public Class fHistogram
             grph.DrawLine(PP, X2a, Y1 + 8, X2a, Y2a)
         Next
 
+        PP.Dispose()
+        grph.Dispose()
         PB.Image = bmp
 
     End Sub
@@ -417,7 +420,7 @@ Public Class fHistogram
 
     Private Sub picHistogram_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picHistogram.MouseUp
         If e.Button = Windows.Forms.MouseButtons.Right Then
-            ContextMenuStrip1.Show(Me, e.Location)
+            ContextMenuStrip1.Show(picHistogram, e.Location)
         End If
 
     End Sub
