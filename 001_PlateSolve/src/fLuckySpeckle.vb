@@ -85,6 +85,7 @@ Public Class fLuckySpeckle
                     lblStatus.Text = "Calculating PSD for Image " & (K + 1)
                     Application.DoEvents()
 
+                    Array.Clear(Cdata, 0, Cdata.Length)
                     For I As Integer = 0 To Px - 1
                         For J As Integer = 0 To Py - 1
                             Cdata(I, J).X = CubeIm.DataMP(I, J, K)
@@ -181,7 +182,7 @@ Public Class fLuckySpeckle
             For J As Integer = 0 To N - 1
                 Sum2 = 0
                 SumLow = 0
-                For K As Integer = 0 To NumGood
+                For K As Integer = 0 To Math.Max(NumGood, 1) - 1
                     Sum2 += PSD(I, J, Merit(K).Index)
                     SumLow += 1
                 Next
@@ -207,7 +208,7 @@ Public Class fLuckySpeckle
 
         ' This is a shrinking-gap sort. For N = 10 the gaps are 4, 3, 2 and 1, and then Int(1 /
         ' 1.3) = 0 ends the loop.
-        Step2 = (N - 1) \ 2 'Faster than N \ 2 - 1  'STEP = ARRAYSIZE\2 - 1
+        Step2 = Math.Max(1, (N - 1) \ 2) 'Faster than N \ 2 - 1  'STEP = ARRAYSIZE\2 - 1
         Do Until Step2 = 0 'Loop the sort until it is complete
             For I As Long = Step2 To N - 1 'Loop the comparison to the bottom of the array
                 J = I - Step2 'Set comparison one step2 smaller than current
@@ -367,6 +368,10 @@ Public Class fLuckySpeckle
     End Sub
 
     Private Sub Put(ByVal S As String)
+    End Sub
+
+    Private Sub fLuckySpeckle_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        RemoveHandler ImageLib.LoadInProgress, AddressOf LoadInProgress
     End Sub
 
     Private Sub fLuckySpeckle_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
