@@ -183,7 +183,9 @@ Public Class PlateMatchTests
                    Prog.CommandLine(Path.Combine(Sky.CatDir, "missing.fits"), "solve")
                    UI.Messages.Clear()
                    Prog.Forms.fMain.Show()
-                   Assert.Contains("Error: File not found: " & Path.Combine(Sky.CatDir, "missing.fits"), UI.Messages)
+                   ' A command line is unattended: a missing file closes the window without a message box.
+                   Assert.Empty(UI.Messages)
+                   Assert.False(Prog.Forms.fMain.Visible)
                    ' A command line turns the library's message boxes off for the whole process.
                    ImageLib.ShowMessageBox = True
 

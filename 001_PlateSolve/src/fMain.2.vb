@@ -225,7 +225,7 @@ Partial Public Class fMain
             If File.Exists(FN) Then
                 OpenImageAndDisplay(FN)
             Else
-                MsgBox("Error: File not found: " & FN)
+                If ShowMsg Then MsgBox("Error: File not found: " & FN)
                 Me.Close()
                 ' The branches below would run on the closed form.
                 Exit Sub
@@ -276,7 +276,7 @@ Partial Public Class fMain
             Rot = PS3.Xform.Rotation
             ' Result goes next to the image, for example m31.fit gives m31_PS3.txt in the same
             ' folder.
-            mString = Path.GetDirectoryName(Param1) & "\" & Path.GetFileNameWithoutExtension(Param1) & "_PS3.txt"
+            mString = Path.Combine(Path.GetDirectoryName(Param1), Path.GetFileNameWithoutExtension(Param1) & "_PS3.txt")
 
 
             ' False overwrites any earlier result file instead of appending.
