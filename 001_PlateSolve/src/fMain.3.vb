@@ -111,7 +111,7 @@ Partial Public Class fMain
 
     Private Sub picMain_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picMain.MouseUp
         If e.Button = Windows.Forms.MouseButtons.Right Then
-            ContextMenuStrip1.Show(Me, e.Location)
+            ContextMenuStrip1.Show(picMain, e.Location)
         Else
             ' Releasing any button other than the right one ends panning.
             Grabbed = False
@@ -202,6 +202,7 @@ Partial Public Class fMain
         Dim I, J As Double
         ' Context menu zooms centre on the point where the mouse went down and do nothing when it
         ' lies outside the image.
+        If ImageNum < 0 Then Exit Sub
         ScreenToImageCoords(MousePosDown.X, MousePosDown.Y, I, J)
         If ValleRa.ImageLib.IsInside(ImageData(ImageNum), I, J) Then
             Display.Zoom += 2
@@ -214,6 +215,7 @@ Partial Public Class fMain
 
     Private Sub ZoomToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ZoomToolStripMenuItem1.Click
         Dim I, J As Double
+        If ImageNum < 0 Then Exit Sub
         ScreenToImageCoords(MousePosDown.X, MousePosDown.Y, I, J)
         If ValleRa.ImageLib.IsInside(ImageData(ImageNum), I, J) Then
             Display.Zoom += 4
@@ -226,6 +228,7 @@ Partial Public Class fMain
 
     Private Sub ZoomToolStripMenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ZoomToolStripMenuItem2.Click
         Dim I, J As Double
+        If ImageNum < 0 Then Exit Sub
         ScreenToImageCoords(MousePosDown.X, MousePosDown.Y, I, J)
         If ValleRa.ImageLib.IsInside(ImageData(ImageNum), I, J) Then
             Display.Zoom -= 2
@@ -238,6 +241,7 @@ Partial Public Class fMain
 
     Private Sub ZoomToolStripMenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ZoomToolStripMenuItem3.Click
         Dim I, J As Double
+        If ImageNum < 0 Then Exit Sub
         ScreenToImageCoords(MousePosDown.X, MousePosDown.Y, I, J)
         If ValleRa.ImageLib.IsInside(ImageData(ImageNum), I, J) Then
             Display.Zoom -= 4
@@ -250,6 +254,7 @@ Partial Public Class fMain
 
     Private Sub ToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem1.Click
         Dim I, J As Double
+        If ImageNum < 0 Then Exit Sub
         ScreenToImageCoords(MousePosDown.X, MousePosDown.Y, I, J)
         If ValleRa.ImageLib.IsInside(ImageData(ImageNum), I, J) Then
             Display.Icen = I
