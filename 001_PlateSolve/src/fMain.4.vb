@@ -195,6 +195,7 @@ Partial Public Class fMain
 
 
             lblStatus.Text = Math.Round(Stats.FWHMmoff, 2)
+            gPen.Dispose()
 
             If Stats.SNR < 1 Then
                 gPen = ePen
@@ -233,6 +234,7 @@ Partial Public Class fMain
             YcenObInt = CInt(YcenScreen)
             e.Graphics.DrawLine(pen, XcenObInt - 5, YcenObInt - 5, XcenObInt + 5, YcenObInt + 5)
             e.Graphics.DrawLine(pen, XcenObInt + 5, YcenObInt - 5, XcenObInt - 5, YcenObInt + 5)
+            pen.Dispose()
 
             ' The background annulus circles are only drawn outside speckle mode.
             If SpeckleActive = False Then
@@ -462,6 +464,7 @@ Partial Public Class fMain
     End Sub
 
     Private Sub SaveImageToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveImageToolStripMenuItem.Click
+        If ImageNum < 0 Then Exit Sub
         SaveFileDialog1.Title = "Save FITS file"
 
         SaveFileDialog1.Filter = "FIT files|*.fit; *.fits; *.fts"
