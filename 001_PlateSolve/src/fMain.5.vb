@@ -200,7 +200,7 @@ Partial Public Class fMain
         'Find average
         For J As Integer = 0 To Npower - 1
             For I As Integer = 0 To Npower - 1
-                PS(I, J) /= ImageData(0).N3
+                PS(I, J) /= Math.Min(ImageData(0).N3, 2000)
             Next
         Next
 
@@ -307,7 +307,7 @@ Partial Public Class fMain
             For J As Integer = 0 To Npower - 1
                 R = (I - Npower / 2) ^ 2 + (J - Npower / 2) ^ 2
                 Apix = Math.Exp(-R / (2 * Sigma ^ 2))
-                F(I, J).X *= Apix
+                If Sigma > 0.0 Then F(I, J).X *= Apix
             Next
         Next
         ReOrder(PSM, F)
@@ -446,7 +446,7 @@ Partial Public Class fMain
     End Sub
 
     ''' <summary>
-    ''' Reorders Lucky in place by decreasing MaxVal with a comb sort: the gap starts at (N - 1) \ 2
+    ''' Reorders Lucky in place by decreasing MaxVal with a comb sort: the gap starts at N \ 2
     ''' and shrinks by a factor of 1.3 until it reaches 0. For example, N = 21 gives gaps 10, 7, 5,
     ''' 3, 2, 1.
     ''' </summary>
@@ -457,7 +457,7 @@ Partial Public Class fMain
         Dim gap, I, J As Long
         Dim V As LuckyType
 
-        gap = (N - 1) \ 2
+        gap = N \ 2
         Do Until gap = 0
             For I = gap To N - 1
                 J = I - gap
@@ -507,6 +507,7 @@ Partial Public Class fMain
         ' No reference star can be set while SpeckleActive is set. The target can still be set,
         ' and only the window is not shown.
         If SpeckleActive Then Exit Sub
+        If ImageNum < 0 Then Exit Sub
 
         fRelativeAstrometry.Show()
         ' With photometry on, the reference is the measured centroid from Stats. Otherwise it is
@@ -525,6 +526,7 @@ Partial Public Class fMain
     End Sub
 
     Private Sub SetTargetLocationToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SetTargetLocationToolStripMenuItem.Click
+        If ImageNum < 0 Then Exit Sub
         If Not SpeckleActive Then fRelativeAstrometry.Show()
 
         If chkPhotometry.Checked Then
