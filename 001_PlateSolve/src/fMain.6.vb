@@ -67,6 +67,16 @@ Partial Public Class fMain
             Exit Sub
         End If
 
+        SaveFileDialog1.Title = "Save FITS file"
+        SaveFileDialog1.Filter = "FIT files|*.fit; *.fits; *.fts"
+        SaveFileDialog1.Filter += "|All files|*.*"
+
+        ' FilterIndex is 1-based, so 1 selects the FIT entry.
+        SaveFileDialog1.FilterIndex = 1
+        If SaveFileDialog1.ShowDialog() <> DialogResult.OK Then
+            Exit Sub
+        End If
+        F = SaveFileDialog1.FileName
         ' The WCS values are built from the plate solution first, then written into the header.
         ' AddWCSDataToHeader returns False when the header already holds WCS keywords. In that
         ' case it is called again with True only if the user accepts a duplicate set.
@@ -78,18 +88,9 @@ Partial Public Class fMain
                 Exit Sub
             End If
         End If
-        SaveFileDialog1.Title = "Save FITS file"
-        SaveFileDialog1.Filter = "FIT files|*.fit; *.fits; *.fts"
-        SaveFileDialog1.Filter += "|All files|*.*"
-
-        ' FilterIndex is 1-based, so 1 selects the FIT entry.
-        SaveFileDialog1.FilterIndex = 1
-        If SaveFileDialog1.ShowDialog() = DialogResult.OK Then
-            F = SaveFileDialog1.FileName
-            ' The file is written from ImageData after the header update, so the saved file
-            ' carries the WCS keywords.
-            WriteFITS(ImageData(ImageNum), F, True)
-        End If
+        ' The file is written from ImageData after the header update, so the saved file
+        ' carries the WCS keywords.
+        WriteFITS(ImageData(ImageNum), F, True)
     End Sub
 
     Private Sub AddWCSDataToFITSFileToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AddWCSDataToFITSFileToolStripMenuItem.Click
@@ -211,10 +212,10 @@ Partial Public Class fMain
     End Sub
 
     ''' <summary>
-    ''' This runs on a mouse click of the check box. picMain.Select moves focus back to the image
+    ''' This runs when the checked state of the check box changes. picMain.Select moves focus back to the image
     ''' before the redraw.
     ''' </summary>
-    Private Sub chkSeqNum_CheckedChanged(sender As Object, e As EventArgs) Handles chkSeqNum.MouseClick
+    Private Sub chkSeqNum_CheckedChanged(sender As Object, e As EventArgs) Handles chkSeqNum.CheckedChanged
         picMain.Select()
         mDisplay.DrawImage()
 
