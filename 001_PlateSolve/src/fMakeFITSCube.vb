@@ -15,7 +15,7 @@ Public Class fMakeFITSCube
         Dim FN(10000) As String
 
         FolderBrowserDialog1.SelectedPath = Application.StartupPath
-        FolderBrowserDialog1.ShowDialog()
+        If FolderBrowserDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
         SubFolder = FolderBrowserDialog1.SelectedPath
         fTest.Put("MakeFITSCube:") : Put("SubFolder = " & SubFolder)
 
@@ -221,17 +221,17 @@ Public Class fMakeFITSCube
                         If rbBayerRGGB.Checked Then
                             ExtractRedCube(ImCube, ImRed)
                             Put("Writing file: " & CubeFileNameRed)
-                            lblSummary.Text = "Created 2 cubes"
+                            NumCubes = NumCubes + 1 : lblSummary.Text = "Created " & CStr(NumCubes) & " cubes"
                             Application.DoEvents()
                             WriteFITS(ImRed, CubeFileNameRed, False)
                             ExtractBlueCube(ImCube, ImBlue)
                             Put("Writing file: " & CubeFileNameBlue)
-                            lblSummary.Text = "Created 3 cubes"
+                            NumCubes = NumCubes + 1 : lblSummary.Text = "Created " & CStr(NumCubes) & " cubes"
                             Application.DoEvents()
                             WriteFITS(ImBlue, CubeFileNameBlue, False)
                             ExtractGreenCube(ImCube, ImGreen)
                             Put("Writing file: " & CubeFileNameGreen)
-                            lblSummary.Text = "Created 4 cubes"
+                            NumCubes = NumCubes + 1 : lblSummary.Text = "Created " & CStr(NumCubes) & " cubes"
                             Application.DoEvents()
                             WriteFITS(ImGreen, CubeFileNameGreen, False)
                         End If
