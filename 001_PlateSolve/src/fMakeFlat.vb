@@ -145,6 +145,7 @@ Public Class fMakeFlat
 
             lblStatus.Text = "Opening Flat " & i & " ..."
             Application.DoEvents()
+            If Kill Then GoTo Finish
             If Not OpenAnyImageType(FlatFileName(i), Im(i)) Then
                 lblStatus.Text = "Can't open Flat number " & i
                 lblStatus.ForeColor = Color.DarkRed
@@ -159,7 +160,12 @@ Public Class fMakeFlat
         N2 = Im(0).N2
         DarkExp = Dark.Exposure
 
-        ' CDbl throws if the clip box is not numeric.
+        ' The clip box must be numeric before CDbl converts it.
+        If Not IsNumeric(txtClip.Text) Then
+            lblStatus.Text = "Please supply a numeric clip value"
+            lblStatus.ForeColor = Color.DarkRed
+            GoTo Finish
+        End If
         Dim Clip As Double = CDbl(txtClip.Text)
 
         ' Calibrate each flat
@@ -171,6 +177,7 @@ Public Class fMakeFlat
             lblStatus.Text = "Calibrating Flat number " & i & " DarkExp = " & DarkExp & "  FlatExp = " & FlatExp
             lblStatus.ForeColor = Color.DarkBlue
             Application.DoEvents()
+            If Kill Then GoTo Finish
             For X As Integer = 0 To N1 - 1
                 For Y As Integer = 0 To N2 - 1
                     ' The dark current is scaled to the flat exposure above the bias level. For
@@ -187,6 +194,7 @@ Public Class fMakeFlat
             lblStatus.Text = "Calculating norm " & i & " ..."
             lblStatus.ForeColor = Color.DarkBlue
             Application.DoEvents()
+            If Kill Then GoTo Finish
             Norm(i) = CalcNorm(Im(i))
 
             Put("Flat number " & i & " DarkExp = " & DarkExp & "  FlatExp = " & FlatExp & "  Norm = " & Norm(i))
@@ -232,10 +240,9 @@ Public Class fMakeFlat
                 Sum = 0
                 Num = 0
                 For i As Integer = 0 To NumFlats - 1
-                    ' Total grows by NumFlats in this pass and again at the final pass, while
-                    ' Removed counts only final rejections. With 10 flats and 1 rejected per
-                    ' pixel, the figure shows 1/20 = 5%.
-                    Total += 1
+                    ' Total grows only at the final pass, matching Removed, which counts only
+                    ' final rejections. With 10 flats and 1 rejected per pixel, the figure shows
+                    ' 1/10 = 10%.
                     If TestVal(i) <= MaxVal And TestVal(i) >= MinVal Then
                         WasUsed(i) = True
                     Else
@@ -292,6 +299,7 @@ Public Class fMakeFlat
             If X Mod 100 = 0 Then
                 lblStatus.Text = (X & " / " & N1 & "  Removed = " & Math.Round(Removed / Total * 100, 2)) & "%"
                 Application.DoEvents()
+                If Kill Then GoTo Finish
             End If
 
         Next
