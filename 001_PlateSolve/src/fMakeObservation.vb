@@ -556,7 +556,7 @@ FoundNumSeqNum:
             ' coordinates from 0 to 1.414.
             Radius = Math.Sqrt(Math.Pow(TransBi(J).Px, 2) + Math.Pow(TransBi(J).Py, 2)) / 2
             For i = 0 To NumSeqNum - 1       'Use the stars that are OK
-                If Stats(i).StarIsOK Then
+                If Stats(i).StarIsOK And Link(i, J).GaiaSN > 0 Then
                     CCDu(NumStarsUsed) = Link(i, J).Xcen / Radius
                     CCDv(NumStarsUsed) = Link(i, J).Ycen / Radius
                     Dim RAGaiaP1 As Double = Stats(i).GaiaRARad
@@ -686,8 +686,9 @@ FoundNumSeqNum:
             Dim Dif As Double
 
             ' This runs over every star, not only accepted ones, so residual elongations exist for
-            ' every row. Only accepted stars enter the RMS.
+            ' every row in each image where the star appears. Only accepted stars enter the RMS.
             For i = 0 To NumSeqNum - 1       'Find the correction of the elongation for each star
+                If Link(i, J).GaiaSN = 0 Then Continue For
                 xs = Link(i, J).Xcen / Radius
                 ys = Link(i, J).Ycen / Radius
                 ElX = MathLib.BipolySurface(BiX, NumCoefAR, xs, ys)
@@ -700,8 +701,8 @@ FoundNumSeqNum:
                 Link(i, J).ResElongX_AS = difX
                 Link(i, J).ResElongY_AS = difY
 
-                ' The sums run over all images and are divided by NumImages later. That divisor is
-                ' every image in the folder, not the number the star appears in.
+                ' The sums run over the images the star appears in and are divided later by the
+                ' number of those images.
                 Stats(i).ResElongX_AS += difX
                 Stats(i).ResElongY_AS += difY
 
@@ -721,8 +722,8 @@ FoundNumSeqNum:
 
         'Find the resultant full elongation rotated to have elongation along the X axis
         For i = 0 To NumSeqNum - 1
-            Stats(i).ResElongX_AS /= NumImages
-            Stats(i).ResElongY_AS /= NumImages
+            Stats(i).ResElongX_AS /= Stats(i).NumImages
+            Stats(i).ResElongY_AS /= Stats(i).NumImages
 
             'This is the calculation for a single, average elongation
             Stats(i).ResElongTheta = Math.Atan2(Stats(i).ResElongY_AS, Stats(i).ResElongX_AS)
@@ -736,15 +737,16 @@ FoundNumSeqNum:
 
 
             For j = 0 To NumImages - 1
+                If Link(i, j).GaiaSN = 0 Then Continue For
                 SDX += (Link(i, j).ResElongX_AS - Stats(i).ResElongX_AS) ^ 2
                 SDY += (Link(i, j).ResElongY_AS - Stats(i).ResElongY_AS) ^ 2
             Next j
-            SDX /= NumImages
-            SDY /= NumImages
+            SDX /= Stats(i).NumImages
+            SDY /= Stats(i).NumImages
 
-            ' At this point SDX and SDY hold mean squared deviations, and their squares are summed
+            ' At this point SDX and SDY hold mean squared deviations, and they are summed
             ' before the root.
-            Stats(i).ResElongSD = Math.Sqrt(SDX ^ 2 + SDY ^ 2)
+            Stats(i).ResElongSD = Math.Sqrt(SDX + SDY)
         Next i
 
 
