@@ -115,6 +115,10 @@ Public Class fMasterDark
         ' An empty suffix falls back to "_Averaged" so the output name never equals the input
         ' name.
         If Suffix = "" Then Suffix = "_Averaged"
+        If rbClippedAverage.Checked = True And Not IsNumeric(txtClipping.Text) Then
+            MsgBox("Please enter a numeric clipping level.")
+            Exit Sub
+        End If
         For i = 0 To NumFiles - 1
             If KillProcess = True Then Exit For
             FileName = ImageFileName(i)
@@ -232,8 +236,10 @@ Line10:
         Dim Clipping As Double
         Dim Pix, DataMin, DataMax As Double
 
-        ' The text is converted implicitly; non-numeric text throws an InvalidCastException here.
-        Clipping = txtClipping.Text
+        ' The text is converted implicitly, and only when clipped averaging uses it.
+        If rbClippedAverage.Checked = True Then
+            Clipping = txtClipping.Text
+        End If
         N1 = Im.N1
         N2 = Im.N2
         N3 = Im.N3
@@ -310,5 +316,10 @@ Line5:
 
     Private Sub fMasterDark_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         IsLoaded = True
+    End Sub
+
+    Private Sub fMasterDark_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        RemoveHandler ImageLib.LoadInProgress, AddressOf LoadInProgress
+        RemoveHandler ImageLib.SaveInProgress, AddressOf SaveInProgress
     End Sub
 End Class
