@@ -6,7 +6,7 @@ Public Class fMatchList
 
     Private Sub cmdClipboard_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClipboard.Click
         ' Clipboard.SetText throws if the text box is empty.
-        Clipboard.SetText(Me.RichTextBox1.Text)
+        If Not String.IsNullOrEmpty(Me.RichTextBox1.Text) Then Clipboard.SetText(Me.RichTextBox1.Text)
     End Sub
 
     Public Sub New()
