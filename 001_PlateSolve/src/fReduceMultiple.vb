@@ -225,6 +225,10 @@ Public Class fReduceMultiple
     End Sub
 
 
+    Private Sub fReduceMultiple_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        RemoveHandler ValleRa.ImageLib.LoadInProgress, AddressOf LoadInProgress
+    End Sub
+
     Private Sub LoadInProgress(ByVal Plane As Integer)
         lblStatus2.Text = "Reading image number " & Plane
         lblStatus2.ForeColor = Color.Black
@@ -293,6 +297,7 @@ Public Class fReduceMultiple
             Application.DoEvents()
 
             'Extract data to a vector for passing to complex FFT
+            Array.Clear(V, 0, V.Length)
             For i2 As Integer = 0 To N1 - 1
                 For j2 As Integer = 0 To N2 - 1
                     V(i2, j2).X = Im.DataMP(i2, j2, j)
@@ -412,6 +417,7 @@ Public Class fReduceMultiple
             Application.DoEvents()
 
             'Extract data to a vector for passing to complex FFT
+            Array.Clear(V2, 0, V2.Length)
             For i As Integer = 0 To N1 - 1
                 For j As Integer = 0 To N2 - 1
                     V2(i, j).X = Im.DataMP(i, j, k)
