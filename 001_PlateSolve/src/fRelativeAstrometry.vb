@@ -23,7 +23,9 @@ Public Class fRelativeAstrometry
     End Sub
 
     Private Sub cmdSendToClipboard_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdSendToClipboard.Click
-        Windows.Forms.Clipboard.SetText(RichTextBox1.Text)
+        If RichTextBox1.Text.Length > 0 Then
+            Windows.Forms.Clipboard.SetText(RichTextBox1.Text)
+        End If
     End Sub
 
     Private Sub cmdClear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClear.Click
