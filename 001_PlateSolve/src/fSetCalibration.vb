@@ -16,9 +16,6 @@ Public Class fSetCalibration
 
     Private Sub fSetCalibration_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
 
-        Config.SetCalTop = Me.Top
-        Config.SetCalLeft = Me.Left
-
         Dim w As Double = Screen.PrimaryScreen.WorkingArea.Width
         Dim h As Double = Screen.PrimaryScreen.WorkingArea.Height
 
@@ -27,6 +24,9 @@ Public Class fSetCalibration
             Me.Top = 15
             Me.Left = 15
         End If
+
+        Config.SetCalTop = Me.Top
+        Config.SetCalLeft = Me.Left
 
     End Sub
 
