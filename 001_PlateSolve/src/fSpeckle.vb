@@ -324,6 +324,7 @@ Public Class fSpeckle
 
     Private Sub fSpeckle_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         fMain.SpeckleActive = False
+        RemoveHandler ValleRa.ImageLib.LoadInProgress, AddressOf Me.LoadInProgress
         Config.UseIntFilter = chkInterference.Checked
         Config.UseGauFilter = chkGaussian.Checked
         Config.UseHPFilter = chkHighPass.Checked
@@ -407,6 +408,7 @@ Public Class fSpeckle
             lblStatus2.Text = "Processing image number " & CStr(I) & " of " & CStr(NPlanes)
             lblStatus2.ForeColor = Color.DarkRed
             Application.DoEvents()
+            ReDim PS(NP, NP)
             For J = 0 To N1 - 1
                 For K = 0 To N2 - 1
                     PS(J, K).X = Im.DataMP(J, K, I)
@@ -669,6 +671,7 @@ Exit1:
             cmdLoad.Enabled = True
             Dim SR As System.IO.StreamReader = My.Computer.FileSystem.OpenTextFileReader(CSVFile)
             NumSpeckleInput = 0
+            IsFirst = True
             SpeckleInputIsOK = True
             Do
                 TempStr = SR.ReadLine()
@@ -686,6 +689,7 @@ Exit1:
                             If NumParms <> NumSpeckleParms Then
                                 SpeckleInputIsOK = False
                                 MsgBox("An error occurred reading CSV file. The number of parameters per line is not consistent. Make sure there are no commas in any field.")
+                                SR.Close()
                                 Exit Sub
                             End If
                         End If
@@ -702,6 +706,7 @@ Exit1:
             SR.Close()
         End If
         fMain.Put("Num Input Lines = " & CStr(NumSpeckleInput) & " Num Parms = " & CStr(NumSpeckleParms))
+        ComboBox1.Items.Clear()
         For I = 0 To NumSpeckleInput - 1
             ComboBox1.Items.Add(CStr(I + 1) & "  " & SpeckleParms(I, 1))
         Next I
@@ -734,6 +739,7 @@ Exit1:
         LastThetaStr = ""
         PSDPref = "_PSD"
         SelectedIndex = ComboBox1.SelectedIndex
+        If SelectedIndex < 0 Then Exit Sub
         ' CSV fields: 1 double-star file, 2 reference file, 3 theta, 4 rho, 5 camera angle, 6
         ' plate scale, 7 target.
         ImStr = SpeckleParms(SelectedIndex, 1)
