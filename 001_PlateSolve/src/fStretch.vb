@@ -58,8 +58,10 @@ Public Class fStretch
         Dim x, y As Integer
 
 
-        Offset = CDbl(txtOffset.Text)
-        Gamma = CDbl(txtExponent.Text)
+        If Not Double.TryParse(txtOffset.Text, Offset) OrElse Not Double.TryParse(txtExponent.Text, Gamma) Then
+            MsgBox("Please enter numeric values")
+            Exit Sub
+        End If
         j = 1 / Gamma
 
         Im1.N1 = Im0.N1
