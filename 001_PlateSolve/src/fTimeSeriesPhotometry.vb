@@ -218,10 +218,9 @@ Public Class fTimeSeriesPhotometry
             ReDim StarTable(I).Photometry(NumFiles)
             ReDim StarTable(I).AveComp(NumFiles)
             For J As Integer = 0 To NumFiles - 1
-                ' CommonMag has no initializer, so when no plate star in this image has the
-                ' entry's SeqNum it keeps the value from the previous pass through this block
-                ' instead of resetting to 0.
-                Dim WeightedSum As Double = 0.0, WeightSum As Double = 0.0, Weight As Double, CommonMag As Double
+                ' CommonMag starts at 0 on each pass, so when no plate star in this image has the
+                ' entry's SeqNum it stays 0.
+                Dim WeightedSum As Double = 0.0, WeightSum As Double = 0.0, Weight As Double, CommonMag As Double = 0.0
                 If Phot(J).Selected Then
                     For K As Integer = 0 To Phot(J).NumPlate - 1
                         Star = Phot(J).Star(K)
@@ -234,9 +233,9 @@ Public Class fTimeSeriesPhotometry
                                 End If
                             End If
                         End If
-                        ' The star's own total is found by SeqNum, not by TableNum, and the last
-                        ' plate star with that SeqNum in the image wins.
-                        If Star.SeqNum = CommonStar Then
+                        ' The star's own total is found by SeqNum, and also by TableNum when the
+                        ' SeqNum is negative; the last matching plate star in the image wins.
+                        If Star.SeqNum = CommonStar AndAlso (CommonStar >= 0 OrElse Star.TableNum = I) Then
                             CommonMag = Star.Total
                         End If
                     Next K
@@ -421,6 +420,8 @@ Public Class fTimeSeriesPhotometry
         StarTable(NumStars).DecRad = Star.DecRad
         StarTable(NumStars).Total = Star.Total
         StarTable(NumStars).Num = 1
+        StarTable(NumStars).AveRelFlux = 0.0
+        StarTable(NumStars).RMSRelFlux = 0.0
         NumStars += 1
         Return Index
     End Function
@@ -457,8 +458,9 @@ Public Class fTimeSeriesPhotometry
         For Each dra As IO.FileInfo In diar1
             Filename = dra.FullName
             ' UCase makes the extension test case-insensitive.
-            If UCase(GenLib.GetExtension(Filename)) = ".CSV" Then
-                ' CSVFileNames holds indices 0 to 1000.
+            If UCase(GenLib.GetExtension(Filename)) = ".CSV" AndAlso UCase(dra.Name) <> "PHOTOMETRY.CSV" Then
+                ' CSVFileNames grows when it is full.
+                If NumFiles > CSVFileNames.GetUpperBound(0) Then ReDim Preserve CSVFileNames(NumFiles * 2)
                 CSVFileNames(NumFiles) = Filename
                 NumFiles += 1
             End If
