@@ -79,10 +79,10 @@ Public Class fTrajectories
         Dim i As Integer
 
         'maximum Expected number of unique GiaiDR2Nums
-        Const MaxSN As Integer = 2000
+        Const MaxSN As Integer = 10000
 
         'maximum expected number of observations of each unique GaiaDR2Num
-        Const MaxPoints As Integer = 500
+        Const MaxPoints As Integer = 1000
 
         'variable to store index values used in processing
         Dim SNIndex, k As Integer
@@ -175,6 +175,10 @@ DoneSN:         'found it. Add data point to this GaiaDR2Num
     Public Sub ProcessObservationStats()
         Dim ObsIndex, SNIndex As Integer
         Dim SN As Integer
+
+        'start from an empty table; all loaded observations are accumulated again below
+        NumSeqNum = 0
+        ReDim Stats(10000)
 
         'first accumulate observations to the structure and count the number of instances per SN.
         For i = 0 To NumObs - 1
