@@ -5,9 +5,13 @@ Public Class fUDSupCat1
 
         ' The button caption doubles as the run state.
         If cmdStart.Text = "Start" Then
+            If Running Then Exit Sub
             Kill = False
             cmdStart.Text = "Stop"
+            Running = True
             MakeUDSupCat()
+            Running = False
+            cmdStart.Text = "Start"
         Else
             cmdStart.Text = "Start"
             Kill = True
@@ -22,6 +26,7 @@ Public Class fUDSupCat1
 
     End Structure
     Private Kill As Boolean
+    Private Running As Boolean
     Private Sub MakeUDSupCat()
 
         Dim GDR2dir, SupCatDir As String
