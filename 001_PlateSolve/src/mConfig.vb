@@ -194,12 +194,12 @@ Module mConfig
             .MaxStars = 500
             .MaxError = 2.0
             .AspectRatio = 1.0
-            .OpenDir = IO.Path.GetDirectoryName(Environment.SpecialFolder.MyDocuments)
-            .SaveDir = IO.Path.GetDirectoryName(Environment.SpecialFolder.MyDocuments)
-            .DarkDir = IO.Path.GetDirectoryName(Environment.SpecialFolder.MyDocuments)
-            .FlatDir = IO.Path.GetDirectoryName(Environment.SpecialFolder.MyDocuments)
-            .DriftCalDir = IO.Path.GetDirectoryName(Environment.SpecialFolder.MyDocuments)
-            .FocusRunDir = IO.Path.GetDirectoryName(Environment.SpecialFolder.MyDocuments)
+            .OpenDir = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
+            .SaveDir = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
+            .DarkDir = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
+            .FlatDir = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
+            .DriftCalDir = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
+            .FocusRunDir = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
             .DarkFile = ""
             .FlatFile = ""
             .AutoCal = False
@@ -286,9 +286,9 @@ Module mConfig
             .CatalogDepth = 0.0
             .SpeckleCalASPerPix = 0.0
             .SpeckleCalCamAngle = 0.0
-            .SpeckleInputDir = IO.Path.GetDirectoryName(Environment.SpecialFolder.MyDocuments)
-            .SpeckleOutputDir = IO.Path.GetDirectoryName(Environment.SpecialFolder.MyDocuments)
-            .PSDDir = IO.Path.GetDirectoryName(Environment.SpecialFolder.MyDocuments)
+            .SpeckleInputDir = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
+            .SpeckleOutputDir = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
+            .PSDDir = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
             ' -1E+100 is the library's mark for no starting coordinate.
             .PA_RACenRad = -1.0E+100
             .PA_DecCenRad = -1.0E+100
