@@ -448,7 +448,7 @@ Public Class ACT
             If LTRiseRad > TWOPI Then LTRiseRad = LTRiseRad - TWOPI
 
             'Solve for LT set
-            LSTtoLT = (RARad2000 + Ha - LSTRad) / 6.300388668550643
+            LSTtoLT = (RAApp + Ha - LSTRad) / 6.300388668550643
             If LSTtoLT < 0 Then LSTtoLT += 1
             LTSetRad = LTRad + LSTtoLT * TWOPI
             If LTSetRad > TWOPI Then LTSetRad = LTSetRad - TWOPI
@@ -457,7 +457,7 @@ Public Class ACT
 
         ' Transit needs no hour-angle offset, because at transit the local sidereal time equals
         ' the right ascension.
-        LSTtoLT = (RARad2000 - LSTRad) / 6.300388668550643
+        LSTtoLT = (RAApp - LSTRad) / 6.300388668550643
         If LSTtoLT < 0 Then LSTtoLT += 1
         LTTransitRad = LTRad + LSTtoLT * TWOPI
         If LTTransitRad > TWOPI Then LTTransitRad = LTTransitRad - TWOPI
