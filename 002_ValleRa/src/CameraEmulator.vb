@@ -164,7 +164,7 @@ Public Class CameraEmulator
         ' The sky electrons in one pixel (scale^2 * 10^(-0.4*sky) * A) stand in for their own
         ' variance and are added in quadrature with read noise. The outer Sqrt of an inner Sqrt
         ' squared equals Sqrt(sky + RN^2).
-        Sigma = Math.Sqrt(Math.Sqrt(ArcSecPerPix ^ 2 * 10 ^ (-0.4 * SkyBackGround) * A) ^ 2 + GuiderReadNoise ^ 2)
+        Sigma = Math.Sqrt(Math.Sqrt(ArcSecPerPix ^ 2 * 10 ^ (-0.4 * SkyBackGround) * A) ^ 2 + GuiderReadNoise ^ 2) / Gain
 
         RMS = Me.RMS / (2.0 * ArcSecPerPix) '(pix)
         PixPerRad = 206264.80624709636 / ArcSecPerPix
@@ -239,7 +239,7 @@ Public Class CameraEmulator
 
         '**************
 
-        'Gaussian noise with correlation units e-
+        'Gaussian noise with correlation units ADU
         AddGaussianNoise(Im, Sigma)
 
         'Saturate the image to 16 bits
@@ -311,7 +311,7 @@ Public Class CameraEmulator
         ArcSecPerPix = (GuiderPixSize / 1000.0) / FocalLength 'radians per pixel
         ArcSecPerPix = ArcSecPerPix * 206264.80624709636 'convert to arcsec
 
-        Sigma = Math.Sqrt(Math.Sqrt(ArcSecPerPix ^ 2 * 10 ^ (-0.4 * SkyBackGround) * A) ^ 2 + GuiderReadNoise ^ 2)
+        Sigma = Math.Sqrt(Math.Sqrt(ArcSecPerPix ^ 2 * 10 ^ (-0.4 * SkyBackGround) * A) ^ 2 + GuiderReadNoise ^ 2) / Gain
 
         RMS = Me.RMS / (2.0 * ArcSecPerPix) 'pixels
         PixPerRad = 206264.80624709636 / ArcSecPerPix
@@ -386,7 +386,7 @@ Public Class CameraEmulator
 
         Next 'Star
 
-        'Gaussian noise with correlation units e-
+        'Gaussian noise with correlation units ADU
         AddGaussianNoise(Im, Sigma)
 
         'Saturate the image to 16 bits
@@ -460,7 +460,7 @@ Public Class CameraEmulator
         ArcSecPerPix = (PixSize * Binning / 1000.0) / FocalLength 'radians per pixel
         ArcSecPerPix = ArcSecPerPix * 206264.80624709636 'convert to arcsec
 
-        Sigma = Math.Sqrt(Math.Sqrt(ArcSecPerPix ^ 2 * 10 ^ (-0.4 * SkyBackGround) * A) ^ 2 + ReadNoise ^ 2)
+        Sigma = Math.Sqrt(Math.Sqrt(ArcSecPerPix ^ 2 * 10 ^ (-0.4 * SkyBackGround) * A) ^ 2 + ReadNoise ^ 2) / Gain
         RMS = Me.RMS / (2.0 * ArcSecPerPix) 'pixels
 
         PixPerRad = 206264.80624709636 / ArcSecPerPix
@@ -523,7 +523,7 @@ Public Class CameraEmulator
 
         End If
 
-        'Gaussian noise with correlation units e-
+        'Gaussian noise with correlation units ADU
         AddGaussianNoise(Im, Sigma)
 
         'Saturate the image to 16 bits
@@ -595,7 +595,7 @@ Public Class CameraEmulator
         ArcSecPerPix = (PixSize * Binning / 1000.0) / FocalLength 'radians per pixel
         ArcSecPerPix = ArcSecPerPix * 206264.80624709636 'convert to arcsec
 
-        Sigma = Math.Sqrt(Math.Sqrt(ArcSecPerPix ^ 2 * 10 ^ (-0.4 * SkyBackGround) * A) ^ 2 + ReadNoise ^ 2)
+        Sigma = Math.Sqrt(Math.Sqrt(ArcSecPerPix ^ 2 * 10 ^ (-0.4 * SkyBackGround) * A) ^ 2 + ReadNoise ^ 2) / Gain
         ' Example: the default 3.0 at binning 1 gives 2.29 pixels; at binning 2 it gives 1.15.
         RMS = Me.RMS / (2.0 * ArcSecPerPix) 'Jitter RMS (pixels)
 
@@ -663,7 +663,7 @@ Public Class CameraEmulator
 
         End If
 
-        'Gaussian noise with correlation units e-
+        'Gaussian noise with correlation units ADU
         AddGaussianNoise(Im, Sigma)
 
         'Saturate the image to 16 bits
