@@ -247,6 +247,8 @@ Public Class CatLib
                             Num = Des
                         Else
                             MsgBox("Error reading number, line = " & Count)
+                            Count += 1
+                            Continue Do
                         End If
                         RAStr = Extract(InStr, 22, 34)
                         DecStr = Extract(InStr, 36, 48)
@@ -408,6 +410,8 @@ Public Class CatLib
                             Num = Des
                         Else
                             MsgBox("Error reading number, line = " & Count)
+                            Count += 1
+                            Continue Do
                         End If
                         RAStr = Extract(InStr, 22, 34)
                         DecStr = Extract(InStr, 36, 48)
