@@ -165,8 +165,8 @@ Public Class Gaia
         ' Sorts the entire catalog by ascending magnitude.
 
         'ShellSort
-        Dim gap As Long = (NumCat - 1) \ 2
-        ' Gap sort: the gap starts at (n-1)\2 and shrinks by a factor of 1.3. For n = 101 it runs
+        Dim gap As Long = NumCat \ 2
+        ' Gap sort: the gap starts at n\2 and shrinks by a factor of 1.3. For n = 101 it runs
         ' 50, 38, 29, 22, 16, 12, 9, 6, 4, 3, 2, 1.
         Dim k As Long
         Dim temp As GaiaType
@@ -196,7 +196,7 @@ Public Class Gaia
         ' Sorts the entire catalog by Dec
 
         'ShellSort
-        Dim gap As Long = (NumCat - 1) \ 2
+        Dim gap As Long = NumCat \ 2
         Dim k As Long
         Dim temp As GaiaType
         Do Until gap = 0
@@ -648,7 +648,7 @@ Public Class Gaia
     Private Sub WriteGaiaCat(ByVal FileName As String, ByVal Cat() As GaiaType, ByVal NumCat As Integer)
         Dim STR1 As System.IO.FileStream
         STR1 = New System.IO.FileStream(FileName,
-        System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.Write)
+        System.IO.FileMode.Create, System.IO.FileAccess.Write)
         Dim BW As New System.IO.BinaryWriter(STR1)
         ' Field order and widths match the layout ReadGaiaFile reads.
         For k As Integer = 0 To NumCat - 1
@@ -667,7 +667,7 @@ Public Class Gaia
         ' FileName = Full path. Writes a catalog of gaia quints
         Dim STR1 As System.IO.FileStream
         STR1 = New System.IO.FileStream(FileName,
-        System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.Write)
+        System.IO.FileMode.Create, System.IO.FileAccess.Write)
         Dim BW As New System.IO.BinaryWriter(STR1)
         For k As Integer = 0 To NumQuint - 1
             BW.Write(CType(Quint(k).D2, Int16))      ' Int16
@@ -724,7 +724,7 @@ Public Class Gaia
         Dim gap As Long
         Dim k As Long
 
-        gap = (NumQuints - 1) \ 2
+        gap = NumQuints \ 2
 
         Do Until gap = 0
             For j As Long = gap To NumQuints - 1
@@ -750,7 +750,7 @@ Public Class Gaia
         Dim gap As Long
         Dim k As Long
 
-        gap = (NumQuints - 1) \ 2
+        gap = NumQuints \ 2
 
         Do Until gap = 0
             For j As Long = gap To NumQuints - 1
