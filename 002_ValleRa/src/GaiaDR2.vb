@@ -138,7 +138,7 @@ Public Class GaiaDR2
         Dim FS As System.IO.FileStream
         Dim BW As System.IO.BinaryWriter
 
-        FS = New System.IO.FileStream(OutputFileName, IO.FileMode.OpenOrCreate, IO.FileAccess.Write)
+        FS = New System.IO.FileStream(OutputFileName, IO.FileMode.Create, IO.FileAccess.Write)
         BW = New System.IO.BinaryWriter(FS)
         For i = 0 To NumCat - 1
             WriteUDCatRecord(BW, Cat(i))
@@ -199,8 +199,8 @@ Public Class GaiaDR2
             costheta = Math.Cos(MathLib.DegToRad(Dec))
             ' PMRAint / 10 is mas/yr, so / 10000 / 3600 gives deg/yr. Dividing by cos(Dec) turns
             ' the on-sky motion into a change in RA, which grows without limit near the poles.
-            pmra = UD.PMRAint / 10000 / 3600 / costheta
-            pmdec = UD.PMDecint / 10000 / 3600
+            pmra = If(UD.PMRAint = -32768, 0.0, UD.PMRAint / 10000 / 3600 / costheta)
+            pmdec = If(UD.PMDecint = -32768, 0.0, UD.PMDecint / 10000 / 3600)
 
             ' Positions are propagated from 2015.5. 100 mas/yr over 10 years moves a star 1
             ' arcsec, or 2.78e-4 deg. An Epoch of 0 or less leaves the catalog position.
@@ -223,8 +223,8 @@ Public Class GaiaDR2
 
         If Epoch > 0 Then
             costheta = Math.Cos(MathLib.DegToRad(dec))
-            pmra = UD.PMRAint / 10000 / 3600 / costheta
-            pmdec = UD.PMDecint / 10000 / 3600
+            pmra = If(UD.PMRAint = -32768, 0.0, UD.PMRAint / 10000 / 3600 / costheta)
+            pmdec = If(UD.PMDecint = -32768, 0.0, UD.PMDecint / 10000 / 3600)
 
             ra = ra + (Epoch - 2015.5) * pmra
             dec = dec + (Epoch - 2015.5) * pmdec
@@ -270,9 +270,7 @@ Public Class GaiaDR2
 
         REM sorts the array Cat. on exit, the records are sorted in increasing RA
 
-        gap = (NumCat - 1) \ 2
-        ' The gap starts at (NumCat - 1) \ 2, so with fewer than three records it is 0 and nothing
-        ' is sorted.
+        gap = NumCat \ 2
         Do Until gap = 0
 
             For i = gap To NumCat - 1
@@ -303,7 +301,7 @@ Public Class GaiaDR2
         Dim BW As System.IO.BinaryWriter
         Dim i As Integer
 
-        FS = New System.IO.FileStream(FileName, IO.FileMode.OpenOrCreate, IO.FileAccess.Write)
+        FS = New System.IO.FileStream(FileName, IO.FileMode.Create, IO.FileAccess.Write)
         BW = New System.IO.BinaryWriter(FS)
 
         For i = 0 To NumCat - 1
@@ -340,7 +338,7 @@ Public Class GaiaDR2
         Dim BW As System.IO.BinaryWriter
         Dim i As Integer
 
-        FS = New System.IO.FileStream(FileName, IO.FileMode.OpenOrCreate, IO.FileAccess.Write)
+        FS = New System.IO.FileStream(FileName, IO.FileMode.Create, IO.FileAccess.Write)
         BW = New System.IO.BinaryWriter(FS)
 
         For i = 0 To NumCat - 1
@@ -1010,7 +1008,7 @@ Public Class GaiaDR2
         ' ic counts every star ReadGaiaDR2SubCat found, including those dropped for lack of room
         ' in Tcat, so the loop is capped at Tcat's last index.
         For ip = 0 To Math.Min(ic - 1, 250000)
-            If NumCat <= Cat.Length Then
+            If NumCat < Cat.Length Then
                 ' Each candidate is written into slot NumCat, but NumCat advances only if the star
                 ' is inside the radius and under MaxStars. A rejected star is overwritten by the
                 ' next one.
@@ -1037,7 +1035,7 @@ Public Class GaiaDR2
 
         REM sorts the array Cat. on exit, the records are sorted in increasing Dec
 
-        gap = (NumCat - 1) \ 2
+        gap = NumCat \ 2
         Do Until gap = 0
 
             For i = gap To NumCat - 1
@@ -1285,7 +1283,7 @@ Public Class GaiaDR2
 
         REM sorts the array Q. on exit, the records are sorted in increasing D34
 
-        gap = (NumQuints - 1) \ 2
+        gap = NumQuints \ 2
 
         Do Until gap = 0
 
