@@ -53,7 +53,7 @@ Public Class GenLib
         ' A missing file returns False, with NLines and NParms already set to zero.
         If System.IO.File.Exists(FullFileName) Then
 
-            Dim objReader As New System.IO.StreamReader(FullFileName)
+            Using objReader As New System.IO.StreamReader(FullFileName)
             Do While objReader.Peek() <> -1
                 Dim TL As String() = Split(objReader.ReadLine(), ",")
                 NumRead = TL.Count
@@ -63,7 +63,7 @@ Public Class GenLib
                 Next
                 LineCount += 1
             Loop
-            objReader.Close()
+            End Using
             NLines = LineCount
             NParms = ParmCount
             Return True
