@@ -85,6 +85,7 @@ Public Class KepLib
         Dim Directory As String
         F = FreeFile()
         Directory = KeplerDirectory & DirectoryTycho & FileName
+        If System.IO.File.Exists(Directory) Then System.IO.File.Delete(Directory)
         FileOpen(F, Directory, OpenMode.Binary, OpenAccess.Write)
         For I = 0 To NumRec - 1
             FilePut(F, Tyc(I))
