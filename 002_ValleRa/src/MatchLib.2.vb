@@ -120,8 +120,8 @@ Partial Public Class MatchLib
     Dim TmpPlate As StarStatsType, Gap As Long, I As Long
 
     ' The comb sort orders ascending and the final loop reverses the result. For NumPlate = 10 the
-    ' gaps are 4, 3, 2, 1, and then 0 ends the loop.
-    Gap = (NumPlate - 1) \ 2
+    ' gaps are 5, 3, 2, 1, and then 0 ends the loop.
+    Gap = NumPlate \ 2
     Do Until Gap = 0
       For I = Gap To NumPlate - 1
         If Plate(I - Gap).SNR > Plate(I).SNR Then
@@ -150,7 +150,7 @@ Partial Public Class MatchLib
 
     ' This is the same comb sort as SortBySNR, keyed on RMS and reversed so the largest RMS comes
     ' first.
-    Gap = (NumPlate - 1) \ 2
+    Gap = NumPlate \ 2
     Do Until Gap = 0
       For I = Gap To NumPlate - 1
         If Plate(I - Gap).RMS > Plate(I).RMS Then
@@ -177,7 +177,7 @@ Partial Public Class MatchLib
     Dim TmpPlate As StarStatsType, Gap As Long, I As Long
 
     ' This is the same comb sort keyed on Total. Callers rely on index 0 being the brightest star.
-    Gap = (NumPlate - 1) \ 2
+    Gap = NumPlate \ 2
     Do Until Gap = 0
       For I = Gap To NumPlate - 1
         If Plate(I - Gap).Total > Plate(I).Total Then
