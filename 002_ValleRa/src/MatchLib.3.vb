@@ -58,7 +58,7 @@ Partial Public Class MatchLib
         BGAve = Sum / Nbg
         ' Variance is computed as E[x^2] - mean^2. Rounding can push it slightly below zero for a
         ' near-flat background.
-        BGSig = Math.Sqrt(Sum2 / Nbg - BGAve ^ 2)
+        BGSig = Math.Sqrt(Math.Max(0, Sum2 / Nbg - BGAve ^ 2))
 
         Stats.BGAve = BGAve
         Stats.BGSig = BGSig
@@ -390,7 +390,7 @@ Partial Public Class MatchLib
 
     End Sub
 
-    Public Shared Function TransformFull3rdOrdPlatetoTP(ByVal Xform As TransformType, ByVal X As Double, ByVal Y As Double, ByRef U As Double, ByVal V As Double) As Boolean
+    Public Shared Function TransformFull3rdOrdPlatetoTP(ByVal Xform As TransformType, ByVal X As Double, ByVal Y As Double, ByRef U As Double, ByRef V As Double) As Boolean
         Dim Ave, X0, Y0 As Double
 
         ' Only the 9-coefficient transform is handled here. Any other count returns False and
@@ -406,7 +406,7 @@ Partial Public Class MatchLib
         Return True
     End Function
 
-    Public Shared Function TransformFull3rdOrdTPtoPlate(ByVal Xform As TransformType, ByVal U As Double, ByVal V As Double, ByRef X As Double, ByVal Y As Double) As Boolean
+    Public Shared Function TransformFull3rdOrdTPtoPlate(ByVal Xform As TransformType, ByVal U As Double, ByVal V As Double, ByRef X As Double, ByRef Y As Double) As Boolean
         Dim Ave, X0, Y0 As Double
 
         If Xform.NumCoef <> 9 Then Return False
@@ -660,6 +660,10 @@ Partial Public Class MatchLib
 
         PlateList.NumPlate = k + 1
 
+        TotalAll = 0 : TotalSquareAll = 0 : Sx2All = 0 : Sx2SquareAll = 0
+        Sy2All = 0 : Sy2SquareAll = 0 : SxyAll = 0 : SxySquareAll = 0
+        RMSAll = 0 : RMSSquareAll = 0 : NumAll = 0
+
         Temp = 0.8 * PlateList.NumPlate
         NEnd = CInt(Temp)   ' NEnd = fraction of stars to keep
 
@@ -776,9 +780,9 @@ Partial Public Class MatchLib
         If MaxRadiusPix < 8 Then MaxRadiusPix = 8
         MaxRadius2 = MaxRadiusPix ^ 2
 
-        For i = PlateList.NumPlate - 1 To 2 Step -1
+        For i = PlateList.NumPlate - 1 To 1 Step -1
 
-            For j = 1 To i - 1
+            For j = 0 To i - 1
 
                 Roundness = ((PlateList.Plate(i).Xcen - PlateList.Plate(j).Xcen) ^ 2 + (PlateList.Plate(i).Ycen - PlateList.Plate(j).Ycen) ^ 2)
                 If Roundness < MaxRadius2 Then
