@@ -703,7 +703,7 @@ EndSearch:
         Dim Temp As OrcaType
 
         '  There are N/(2^k) elements in the kth pass through the list.
-        jump = (NumCat - 1) \ 2
+        jump = NumCat \ 2
         ' Make succesively smaller jumps through the list.
         Do While jump <> 0
 
