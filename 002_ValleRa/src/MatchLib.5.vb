@@ -189,10 +189,10 @@ Partial Public Class MatchLib
 
                                 CN2 = 0
                                 For J2 = 0 To NumUDCat - 1
-                                    If J2 = OutCat.S0 Then Continue For
-                                    If J2 = OutCat.S1 Then Continue For
-                                    If J2 = OutCat.S2 Then Continue For
-                                    If J2 = OutCat.S3 Then Continue For
+                                    If UDCat(J2).SeqNum = OutCat.S0 Then Continue For
+                                    If UDCat(J2).SeqNum = OutCat.S1 Then Continue For
+                                    If UDCat(J2).SeqNum = OutCat.S2 Then Continue For
+                                    If UDCat(J2).SeqNum = OutCat.S3 Then Continue For
                                     If CN2 >= MaxStarUse - 1 Then Continue For
                                     GaiaDR2.GetUDcatRARadDecRadMag(UDCat(J2), RADeg, DecDeg, Mag, Epoch)
                                     If MathLib.DistanceRADec(RADeg, DecDeg, RACen, DecCen) < RAEdgeRad Then
