@@ -660,7 +660,7 @@ SkipSearch:
         Dim UsingGaia As Boolean
 
         ' --------------------------- Try the UC4 local method -----------------------------
-        If Not KillPlateSolve And System.DateTime.Now.Ticks / 10000000.0 - t0 <= MaxTime Then
+        If RetVal Or (Not KillPlateSolve And System.DateTime.Now.Ticks / 10000000.0 - t0 <= MaxTime) Then
 
             If Not RetVal And UC4CatExists And EnableUC4Local Then
                 RetVal = InitialMatchLocalOrca(PL, False, 1.0)
@@ -693,7 +693,7 @@ SkipSearch:
 
             'Return if the kill plate solve flag is set to signal that the user has canceled the operation
 
-            If Not KillPlateSolve And System.DateTime.Now.Ticks / 10000000.0 - t0 <= MaxTime Then
+            If RetVal Or (Not KillPlateSolve And System.DateTime.Now.Ticks / 10000000.0 - t0 <= MaxTime) Then
 
                 ' --------------------------- Try the UC4 all sky method -----------------------------
                 If Not RetVal And UC4CatExists And EnableUC4AllSky Then
@@ -705,7 +705,7 @@ SkipSearch:
 
                 'Return if the kill plate solve flag is set
 
-                If Not KillPlateSolve And System.DateTime.Now.Ticks / 10000000.0 - t0 <= MaxTime Then
+                If RetVal Or (Not KillPlateSolve And System.DateTime.Now.Ticks / 10000000.0 - t0 <= MaxTime) Then
 
                     'Try the match again with a 1.5 expansion in field size to see if it works
 
@@ -721,7 +721,7 @@ SkipSearch:
                         End If
                     End If
 
-                    If Not KillPlateSolve And System.DateTime.Now.Ticks / 10000000.0 - t0 <= MaxTime Then
+                    If RetVal Or (Not KillPlateSolve And System.DateTime.Now.Ticks / 10000000.0 - t0 <= MaxTime) Then
 
                         'Retest with a further 1.5 expansion in field size
 
@@ -735,7 +735,7 @@ SkipSearch:
                             End If
                         End If
 
-                        If Not KillPlateSolve And System.DateTime.Now.Ticks / 10000000.0 - t0 <= MaxTime Then
+                        If RetVal Or (Not KillPlateSolve And System.DateTime.Now.Ticks / 10000000.0 - t0 <= MaxTime) Then
 
                             'Now try the original field size again
 
@@ -751,7 +751,7 @@ SkipSearch:
                                 End If
                             End If
 
-                            If Not KillPlateSolve And System.DateTime.Now.Ticks / 10000000.0 - t0 <= MaxTime Then
+                            If RetVal Or (Not KillPlateSolve And System.DateTime.Now.Ticks / 10000000.0 - t0 <= MaxTime) Then
 
                                 If RetVal Then
                                     ' Refinement uses the same catalogue family that produced the
