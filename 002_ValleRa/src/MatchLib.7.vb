@@ -305,7 +305,10 @@ Partial Public Class MatchLib
         EnableUC4Local = True
         EnableUC4AllSky = True
         EnableGaiaLocal = True
-        If Not (UCAC4.VerifyCatalog() And VerifyCatalog()) Then Return False
+        If Not (UCAC4.VerifyCatalog() And VerifyCatalog()) Then
+            BusySolving = False
+            Return False
+        End If
 
         ' -1.0E+100 is the "no coordinate" marker. Header coordinates that parse take priority
         ' over RARadStart and DecRadStart.
