@@ -504,9 +504,9 @@ p360:
         Dim NBig As Long
 
         N = NumStarsUsed
-        ' T gets room for N(N-1)(N-2)/12 triangles, half of all triples; N = 45 gives 7095 slots.
+        ' T gets room for N(N-1)(N-2)/6 triangles, all triples; N = 45 gives 14190 slots.
         ' Entries start at index 1.
-        NBig = CLng(N * (N - 1) * (N - 2) / 12)
+        NBig = CLng(N * (N - 1) * (N - 2) / 6)
         ReDim T(0 To NBig + 1)
 
         Dim A, B, C As Double
