@@ -1760,7 +1760,7 @@ Label6:
 		If N < 2 Then PercentileValue = B(0) : Exit Function
 		Sort(B, N)
 		PCT = Percentile / 100.0# * (N - 1.0#)
-		index = N - 1 - PCT
+		index = PCT
 		PercentileValue = B(index)
 	End Function
 	Public Shared Sub Sort(ByRef A() As Double, ByVal N As Integer)
@@ -1770,7 +1770,7 @@ Label6:
 		Dim temp As Double
 		' Comb sort is for quick sorting the top n-1 elements
 		' such that the array isn't too far out of order
-		gap = (N - 1) \ 2
+		gap = Max((N - 1) \ 2, 1)
 		' Comb sort over A(0) to A(N-1), ascending. Gaps shrink by 1.3, so N = 10 uses gaps 4, 3,
 		' 2, 1.
 		Do While gap
@@ -2291,8 +2291,8 @@ NoFitQuad2D:
 		' Sigma:	     Returns the standard deviation
 		' Plane:	     For a real image it doesn't matter, set this an integer zero 
 		'					or higher to use that plane for a multiplane image
-		Dim Size As Integer = 1000000
-		' The buffer holds 1,000,001 samples. A 2001 x 2001 image with Decimation 2 yields 1000 x
+		Dim Size As Integer = (Im.N1 \ Decimation + 1) * (Im.N2 \ Decimation + 1)
+		' The buffer is sized to hold every sample. A 2001 x 2001 image with Decimation 2 yields 1000 x
 		' 1000 samples, because the border rows and columns are skipped.
 		Dim Array(Size) As Double
 		Dim i, j, Count, Num, Passes, Max As Integer
