@@ -1116,7 +1116,7 @@ Public Class PXPLib
             JD = Me.CalPoint(Index).JDMark
         End If
     End Sub
-    Public Sub GetCalPointErrors(ByVal Index As Integer, ByRef DistErr As Double, ByRef RAErr As Double, ByRef DecErr As Double, ByRef ThetaErr As Double, ByVal PhiErr As Double)
+    Public Sub GetCalPointErrors(ByVal Index As Integer, ByRef DistErr As Double, ByRef RAErr As Double, ByRef DecErr As Double, ByRef ThetaErr As Double, ByRef PhiErr As Double)
         '------------------------------------------------------------------
         ' only runs if there are data points
         ' Get Display Values
@@ -1138,8 +1138,8 @@ Public Class PXPLib
         ' then set the encoder offsets so that the encoder values will show the star is at RA2000, Dec2000.
         Dim ThetaEncStar As Double, PhiEncStar As Double
         J2000toEnc(LST, JD, RA2000, Dec2000, Tsign, ThetaEncStar, PhiEncStar)
-        Me.PhiEncOffset = PhiEncStar - PhiEnc
-        Me.ThetaEncOffset = ThetaEncStar - ThetaEnc
+        Me.PhiEncOffset = Me.PhiEncOffset + PhiEnc - PhiEncStar
+        Me.ThetaEncOffset = Me.ThetaEncOffset + ThetaEnc - ThetaEncStar
     End Sub
     Public Sub RemoveCalPoint(ByVal Index As Integer)
         '------------------------------------------------------------------
@@ -1503,18 +1503,21 @@ Public Class PXPLib
                     Fields = IndividualLine.Split(Seps, System.StringSplitOptions.None)
                     If Fields.GetLength(0) < 2 Then
                         ReadHorizonFile = False
+                        FileText.Close()
                         Exit Function
                     End If
                     If IsNumeric(Fields(0)) Then
                         Az(JJ) = Fields(0)
                     Else
                         ReadHorizonFile = False
+                        FileText.Close()
                         Exit Function
                     End If
                     If IsNumeric(Fields(1)) Then
                         El(JJ) = Fields(1)
                     Else
                         ReadHorizonFile = False
+                        FileText.Close()
                         Exit Function
                     End If
                     JJ = JJ + 1
@@ -1719,6 +1722,7 @@ Public Class PXPLib
         Dim TempPoints(5000) As MathLib.Vect3
         Seps(0) = ","
         FileText = My.Computer.FileSystem.OpenTextFileReader(FullFileName)
+        Try
         Do
             IndividualLine = FileText.ReadLine
             If Not IsNothing(IndividualLine) Then
@@ -1730,9 +1734,11 @@ Public Class PXPLib
                 ii = ii + 1
             End If
         Loop Until IndividualLine Is Nothing
+        Finally
+            FileText.Close()
+        End Try
 
         NumPoints = ii
-        FileText.Close()
 
         ReDim PointsOnSphere(NumPoints)
         ReDim Removed(NumPoints)
