@@ -83,7 +83,7 @@ Public Class PlotLib
         picH = pic.Height
         ' Each call replaces the buffer with one sized to the picture box at that moment. DrawPlot
         ' calls this every time, so a resized box gets a matching buffer.
-        If HaveBuffer Then videobuffer.Dispose()
+        If HaveBuffer Then grph.Dispose() : videobuffer.Dispose()
         videobuffer = New Bitmap(picW, picH, Imaging.PixelFormat.Format32bppRgb) 'create video buffer
         videobuffer.MakeTransparent()
         grph = Graphics.FromImage(videobuffer)
@@ -510,6 +510,7 @@ Public Class PlotLib
                         ByVal Color As Color)
         Dim LinePen As New Pen(Color)
         grph.DrawLine(LinePen, CInt(i0), CInt(j0), CInt(i1), CInt(j1))
+        LinePen.Dispose()
     End Sub
     ''' <summary>
     ''' Hjustify is -1 for left, 0 for centre and 1 for right. Vjustify is -1 for top, 0 for centre
@@ -589,6 +590,8 @@ SkipCheck:
         brush.Dispose()
         bgbrush.Dispose()
         TextFont.Dispose()
+        RectanglePen.Dispose()
+        m.Dispose()
         Return (DidDraw)
     End Function
     Private Sub DrawBorder()
@@ -604,9 +607,9 @@ SkipCheck:
         horzCenter = (picW - RightMargin + LeftMargin) / 2
         VertCenter = (picH - BottomMargin + TopMargin) / 2
         DrawText(GraphTitle, horzCenter, 4, TextColor, 0, -1, 0, 10, False)
-        ' The x axis label sits a fixed 60 pixels above the bottom of the image, regardless of
-        ' BottomMargin.
-        DrawText(XAxisLabel, horzCenter, picH - 60, TextColor, 0, -1, 0, 10, False)
+        ' The x axis label sits with its bottom 4 pixels above the bottom of the image, regardless
+        ' of BottomMargin.
+        DrawText(XAxisLabel, horzCenter, picH - 4, TextColor, 0, 1, 0, 10, False)
         DrawText(YAxisLabel, 4, VertCenter, TextColor, 0, -1, -90, 10, False)
         DrawText(ytext, Me.LeftMargin + 3, Me.TopMargin + 3, Me.TextColor, -1, -1, 0, 9, False, True)
         DrawText(xtext, picW - Me.RightMargin - 1, picH - Me.BottomMargin - 2, Me.TextColor, 1, 1, 0, 9, False, True)
@@ -624,12 +627,14 @@ SkipCheck:
         Dim strsize As SizeF
         'first, measure the size of the strings
         strsize = grph.MeasureString("Tqp", LegendFont)
+        LegendFont.Dispose()
         ' "Tqp" spans both ascender and descender, giving one row height that is used for every
         ' entry.
         LegTextHeight = CInt(Math.Max(Math.Round(strsize.Height), LegTextHeight))
         For i = 0 To numLeg - 1
             TextFont = New Font("Arial", LegendFontSize, FontStyle.Regular, GraphicsUnit.Point, 0)
             strsize = grph.MeasureString(legString(i), TextFont)
+            TextFont.Dispose()
             If legSymbol(i) >= 0 Then LegSymbolWidth = Math.Max(LegSymbolWidth, 20)
             If legLine(i) Then LegSymbolWidth = Math.Max(LegSymbolWidth, 20)
             LegTextWidth = CInt(Math.Max(Math.Round(strsize.Width), LegTextWidth))
@@ -718,7 +723,8 @@ SkipCheck:
             Dim Y As Double
             Dim color As Color
 
-            i = CInt(ScaleXtoPixels(xSym(k)))
+            Y = Math.Round(ScaleXtoPixels(xSym(k)))
+            If Math.Abs(Y) < 65000 Then i = CInt(Y) Else i = 0
             Y = Math.Round(ScaleYtoPixels(ySym(k)))
             ' An invalid y maps to the 1.0E+30 value, which CInt cannot hold. It is replaced by
             ' row 0, which IsInside rejects whenever TopMargin is above zero.
@@ -777,12 +783,13 @@ SkipCheck:
         Dim ymaxPix As Double = picH - BottomMargin
 
         ' (x0, y0) must be the point inside the plot area. The y edges are tested before the x
-        ' edges, so when the outside point lies beyond a corner the x-edge result overwrites the
-        ' y-edge one. When the segment runs parallel to an edge, only the edge coordinate is set.
+        ' edges, and the x edges are then tested against the y-clipped point, so when the outside
+        ' point lies beyond a corner the nearer edge wins. When the segment runs parallel to an edge, only the edge coordinate is set.
+        xclip = x1 : yclip = y1
         If y1 > ymaxPix Then yclip = ymaxPix : If y1 - y0 <> 0 Then xclip = x0 + (x1 - x0) * (yclip - y0) / (y1 - y0)
         If y1 < yminPix Then yclip = yminPix : If y1 - y0 <> 0 Then xclip = x0 + (x1 - x0) * (yclip - y0) / (y1 - y0)
-        If x1 > xmaxPix Then xclip = xmaxPix : If x1 - x0 <> 0 Then yclip = y0 + (y1 - y0) * (xclip - x0) / (x1 - x0)
-        If x1 < xminPix Then xclip = xminPix : If x1 - x0 <> 0 Then yclip = y0 + (y1 - y0) * (xclip - x0) / (x1 - x0)
+        If xclip > xmaxPix Then xclip = xmaxPix : If x1 - x0 <> 0 Then yclip = y0 + (y1 - y0) * (xclip - x0) / (x1 - x0)
+        If xclip < xminPix Then xclip = xminPix : If x1 - x0 <> 0 Then yclip = y0 + (y1 - y0) * (xclip - x0) / (x1 - x0)
     End Sub
     Public Function IsInside(ByVal x As Double, _
                              ByVal y As Double) As Boolean
