@@ -208,8 +208,9 @@ Public Class SpeckleLib
         Dim CheckSum As Double, PhaseCheckSum As Double, Check As Double, Sum As Double, Arg As Single
 
         ' A missing or short file throws from File.Open or a Read call; nothing here catches it,
-        ' so Close and the cursor reset run only after a full read.
+        ' but once the file is open Close and the cursor reset still run.
         BSReader = New System.IO.BinaryReader(IO.File.Open(FullFileName, IO.FileMode.Open, IO.FileAccess.Read))
+        Try
         Cursor.Current = Cursors.WaitCursor
         N = BSReader.ReadInt32()
         ReDim PS(0 To N, 0 To N)
@@ -245,8 +246,10 @@ Public Class SpeckleLib
             Next i
         Next j
         PhaseCheckSum = BSReader.ReadDouble()
-        BSReader.Close()
-        Cursor.Current = Cursors.Default
+        Finally
+            BSReader.Close()
+            Cursor.Current = Cursors.Default
+        End Try
         ' Sums are compared for exact equality, so they must be formed in the same order and
         ' precision as when written. On False, PS and Phase are already filled.
         If PhaseCheckSum = Check And CheckSum = Sum Then ReadBS = True Else ReadBS = False
