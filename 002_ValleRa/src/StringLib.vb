@@ -684,9 +684,9 @@ Public Class StringLib
         ' max length
         '
         If NewS.Length > MaxLength Then
-            ' Keeps MaxLength - 2 characters and adds "...", so MaxLength 10 gives 8 + 3 = 11
+            ' Keeps MaxLength - 3 characters and adds "...", so MaxLength 10 gives 7 + 3 = 10
             ' characters.
-            NewS = Left(NewS, MaxLength - 2) + "..."
+            NewS = Left(NewS, Math.Max(0, MaxLength - 3)) + "..."
         End If
 
         Return NewS
@@ -876,9 +876,8 @@ Public Class StringLib
 
         S2 = S
         Do While Len(S2) < Num
-            ' Two spaces are added per pass, so an odd shortfall ends one wider than Num: a length
-            ' of 3 padded to Num 6 gives 7.
-            S2 = "  " & S2
+            ' One space is added per pass, so a length of 3 padded to Num 6 gives exactly 6.
+            S2 = " " & S2
         Loop
 
         PadFrontStr = S2
@@ -923,11 +922,11 @@ Public Class StringLib
 
         IsLetter = True
 
-        ' Only the code of the first character is checked; codes 65 to 90 and 96 to 122 count as
+        ' Only the code of the first character is checked; codes 65 to 90 and 97 to 122 count as
         ' letters.
         If Asc(C) < 65 Then IsLetter = False
 
-        If Asc(C) > 90 And Asc(C) < 96 Then IsLetter = False
+        If Asc(C) > 90 And Asc(C) < 97 Then IsLetter = False
 
         If Asc(C) > 122 Then IsLetter = False
 
@@ -1017,7 +1016,7 @@ Public Class StringLib
         ' with no quote handling. NParms is the width of the widest row. A missing file returns
         ' False with both counts 0, and an empty file returns True with 0 lines.
         If (IO.File.Exists(FullFileName)) Then
-            Dim DataIn As New IO.StreamReader(FullFileName)
+            Using DataIn As New IO.StreamReader(FullFileName)
             Do While DataIn.Peek() <> -1
                 S = DataIn.ReadLine
                 Dim Tokens As String() = Split(S, ",")
@@ -1031,6 +1030,7 @@ Public Class StringLib
             NLines = ISample
             NParms = MaxNP
             DataIn.Close()
+            End Using
             ReadCSV = True
         Else
             ReadCSV = False
@@ -1060,7 +1060,7 @@ Public Class StringLib
 
         ' Same contract as ReadCSV, splitting on tab characters.
         If (IO.File.Exists(FullFileName)) Then
-            Dim DataIn As New IO.StreamReader(FullFileName)
+            Using DataIn As New IO.StreamReader(FullFileName)
             Do While DataIn.Peek() <> -1
                 S = DataIn.ReadLine
                 Dim Tokens As String() = Split(S, vbTab)
@@ -1074,6 +1074,7 @@ Public Class StringLib
             NLines = ISample
             NParms = MaxNP
             DataIn.Close()
+            End Using
             ReadTabSepValues = True
         Else
             ReadTabSepValues = False
@@ -1102,7 +1103,7 @@ Public Class StringLib
 
         ' Same contract as ReadCSV, splitting on the pipe character.
         If (IO.File.Exists(FullFileName)) Then
-            Dim DataIn As New IO.StreamReader(FullFileName)
+            Using DataIn As New IO.StreamReader(FullFileName)
             Do While DataIn.Peek() <> -1
                 S = DataIn.ReadLine
                 Dim Tokens As String() = Split(S, "|")
@@ -1116,6 +1117,7 @@ Public Class StringLib
             NLines = ISample
             NParms = MaxNP
             DataIn.Close()
+            End Using
             ReadPipeSepValues = True
         Else
             ReadPipeSepValues = False
