@@ -70,6 +70,9 @@ Public Class TimeLib
         GSTn = GST0 + GSTequiv
         ' GST0 grows by about 2400 hours per century, so this removes whole days, about 100 passes
         ' for present dates.
+        Do While (GSTn < 0.0)
+            GSTn = GSTn + 24.0
+        Loop
         Do While (GSTn > 24.0)
             GSTn = GSTn - 24.0
         Loop
@@ -77,6 +80,8 @@ Public Class TimeLib
         GSTmm = CInt(Int((GSTn - GSThh) * 60.0))
         GSTss = CInt(Int((GSTn - CDbl(GSThh) - CDbl(GSTmm) / 60.0) * 3600.0))
         GSTms = CInt(Int((GSTn - CDbl(GSThh) - CDbl(GSTmm) / 60.0 - CDbl(GSTss) / 3600.0) * 3600.0 * 1000.0))
+        If GSTms < 0 Then GSTms = 0
+        If GSTms > 999 Then GSTms = 999
         ' Only the time of day is sidereal; the date stays the UT calendar date.
         UTtoGST = New Date(UTC.Year, UTC.Month, UTC.Day, GSThh, GSTmm, GSTss, GSTms)
     End Function
@@ -210,6 +215,8 @@ Public Class TimeLib
         Message = reader.ReadToEnd
         writer.Close()
         reader.Close()
+        proc.WaitForExit()
+        proc.Close()
 
         StrLen = Len(Message)
         TheNTPChar = InStr(Message, "NTP: ")
