@@ -688,6 +688,7 @@ Public Class UCAC4
                     Index(K, J) = Reader.ReadInt32()
                 Next J
             Next K
+            Reader.Close()
 
         Else
             [Lib] = UCAC4Dir & DirectoryUC4 & "Index.UC4"
@@ -714,6 +715,7 @@ Public Class UCAC4
                     Mag14Index(K, J) = Reader.ReadInt32()
                 Next J
             Next K
+            Reader.Close()
 
         Else
             [Lib] = UCAC4Dir & DirUC4Mag14 & "Index.UC4"
