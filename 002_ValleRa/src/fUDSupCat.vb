@@ -25,7 +25,7 @@ Public Class fUDSupCat
             cmdStart.Text = "Stop"
             MakeUDSupCat()
         Else
-            cmdStart.Text = "Start"
+            cmdStart.Text = "Stopping"
             Me.Kill = True
         End If
 
@@ -103,6 +103,7 @@ Public Class fUDSupCat
                 Return
             End If
         Next i
+        cmdStart.Text = "Start"
     End Sub
     Private Sub Put(S As String)
         ListBox1.Items.Add(S)
