@@ -10,7 +10,7 @@ Public Class fAnalyzeAllPSCSVFiles
     Public ImageFolder As String
     Public NumFiles As Integer
     ''' <summary>
-    ''' This holds up to 1001 folder paths, filled by GetAllFiles.
+    ''' This starts with room for 1001 folder paths, filled and grown by GetAllFiles.
     ''' </summary>
     Private SubFolderPath(1000) As String
     Private NumFolders As Integer
@@ -119,6 +119,7 @@ Public Class fAnalyzeAllPSCSVFiles
                         NumFiles += 1
                     End If
                 Next
+                If NumFolders > UBound(SubFolderPath) Then ReDim Preserve SubFolderPath(2 * NumFolders)
                 SubFolderPath(NumFolders) = OnlySubFolder
                 NumFolders += 1
             Next
@@ -291,11 +292,13 @@ Public Class fAnalyzeAllPSCSVFiles
             Dim Ext As String = IO.Path.GetExtension(FileName)
             Dim SubDirectory As String = Strings.Right(GetFileNameNoExtension(FileName), 3)
             If UCase(Ext) = ".CSV" And SubDirectory = "_PA" Then
+                If NumFilesFound > UBound(CSVFileList) Then ReDim Preserve CSVFileList(2 * NumFilesFound)
                 CSVFileList(NumFilesFound) = FileName
                 NumFilesFound += 1
             End If
         Next
         Put("   Numfiles: " & NumFilesFound)
+        If NumFilesFound > UBound(ImParms) Then ReDim Preserve ImParms(NumFilesFound)
         If NumFilesFound = 0 Then
             Exit Sub
         End If

@@ -53,7 +53,7 @@ Public Class fCalcAstrometricStatistics
     Public OutputFullFileName As String
     Public NumFiles As Integer
     ''' <summary>
-    ''' A folder with more than 1001 CSV files overruns this array.
+    ''' FileNames grows when a folder holds more than 1001 CSV files.
     ''' </summary>
     Public FileNames(1000) As String
     ''' <summary>
@@ -487,6 +487,7 @@ GotG:
                 FileName = FileNamei.FullName
                 Extension = UCase(GetExtension(FileName))
                 If Extension = ".CSV" Or Extension = ".csv" Then
+                    If NumFiles > UBound(FileNames) Then ReDim Preserve FileNames(2 * NumFiles)
                     FileNames(NumFiles) = FileName
                     NumFiles += 1
                 End If

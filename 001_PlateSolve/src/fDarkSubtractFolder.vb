@@ -6,7 +6,7 @@ Public Class fDarkSubtractFolder
 
 
     ''' <summary>
-    ''' Holds indices 0 to 1000. In single-folder mode, index 0 is ImageFolder itself.
+    ''' Starts with indices 0 to 1000 and grows as needed. In single-folder mode, index 0 is ImageFolder itself.
     ''' </summary>
     Dim SubFolderPath(1000) As String
     Dim NumFolders As Integer
@@ -93,6 +93,7 @@ Public Class fDarkSubtractFolder
                         NumFiles = NumFiles + 1
                     End If
                 Next sFile
+                If NumFolders > UBound(SubFolderPath) Then ReDim Preserve SubFolderPath(2 * NumFolders)
                 SubFolderPath(NumFolders) = FolderName
                 NumFolders += 1
             Next sFolder
@@ -191,6 +192,7 @@ Public Class fDarkSubtractFolder
         For Each sFile As String In System.IO.Directory.GetFiles(FolderName)
             FileExt = System.IO.Path.GetExtension(sFile)
             If UCase(FileExt) = ".FITS" Or UCase(FileExt) = ".FIT" Or UCase(FileExt) = ".FTS" Then
+                If NumFiles > UBound(FitsFiles) Then ReDim Preserve FitsFiles(2 * NumFiles)
                 FitsFiles(NumFiles) = sFile
                 NumFiles += 1
             End If

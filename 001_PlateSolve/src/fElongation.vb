@@ -240,6 +240,7 @@ Public Class fElongation
                         NumFiles = NumFiles + 1
                     End If
                 Next
+                If NumFolders > UBound(SubFolderPath) Then ReDim Preserve SubFolderPath(2 * NumFolders)
                 SubFolderPath(NumFolders) = subFolderName
                 NumFolders += 1
             Next

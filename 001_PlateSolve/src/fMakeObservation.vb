@@ -183,11 +183,13 @@ Public Class fMakeObservation
             ' The extension check ignores case, but the "_PA" suffix must be upper case.
             If UCase(extension) = ".CSV" And RightStr = "_PA" Then
                 'OK, we have a file extension we like
+                If NumCSVFiles > UBound(CSVFile) Then ReDim Preserve CSVFile(2 * NumCSVFiles)
                 CSVFile(NumCSVFiles) = T
                 NumCSVFiles += 1
             End If
         Next
         Put("   Numfiles: " & NumCSVFiles)
+        If NumCSVFiles > UBound(ImParms) Then ReDim Preserve ImParms(NumCSVFiles)
 
 
         ' A folder with no matching files writes no output file.
@@ -997,7 +999,8 @@ FoundNumSeqNum:
                     End If
                 Next
                 ' Every direct subfolder is recorded, with or without matching files, and
-                ' ProcessDirectory skips the empty ones. SubFolderPath holds 1001 entries.
+                ' ProcessDirectory skips the empty ones. SubFolderPath grows as needed.
+                If NumFolders > UBound(SubFolderPath) Then ReDim Preserve SubFolderPath(2 * NumFolders)
                 SubFolderPath(NumFolders) = D               'Each of the subfolders is stored here.
                 NumFolders += 1
             Next
