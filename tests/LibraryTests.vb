@@ -89,6 +89,18 @@ Public Class LibraryTests
         Assert.Equal(CUInt(RA * 10000000.0), Cat(0).RAint)
         Assert.Equal(CInt(S.Mag), CInt(Cat(0).Magint))
         Assert.Equal(Cat(0).Decint, GaiaDR2.ReadUDRecordBySeqNum(UDSeq).Decint)
+        ' A file written again with fewer stars holds only those.
+        Dim Again = Path.Combine(Sky.CatDir, "again.cat"), R() As GaiaDR2.UDCatType = Nothing, NR As Integer
+        GaiaDR2.WriteUDCat(Again, {Cat(0), Cat(0), Cat(0)}, 3)
+        GaiaDR2.WriteUDCat(Again, Cat, 1)
+        Assert.True(GaiaDR2.ReadUDFile(Again, R, NR))
+        Assert.Equal(1, NR)
+        ' A motion too large for the record is stored as -32768 and moves the star to no other epoch.
+        Dim Fast = Cat(0), R0, D0, R1, D1, G As Double
+        Fast.PMRAint = -32768 : Fast.PMDecint = -32768
+        GaiaDR2.GetUDcatRARadDecRadMag(Fast, R0, D0, G)
+        GaiaDR2.GetUDcatRARadDecRadMag(Fast, R1, D1, G, 2025.5)
+        Assert.Equal({R0, D0}, {R1, D1})
 
         ' At RA 30 the zones and bands hold only their fillers: nothing is found.
         DistAS = -1
@@ -168,6 +180,11 @@ Public Class LibraryTests
         Next
         Assert.InRange(MI - (128 + X * 264000 / 9), -1.0, 1.0)
         Assert.InRange(MJ - (128 + Y * 264000 / 9), -1.0, 1.0)
+        ' No sky and no star at RA 30: the noise is the read noise in ADU, 15 e- at 1.6 e-/ADU.
+        C.SkyBackGround = 99
+        C.MakeMainImage(Im, D(30), D(20), 0, 1)
+        Dim V = Enumerable.Range(0, 256 * 256).Select(Function(K) Im.Data(K \ 256, K Mod 256)).ToArray(), Mean = V.Average()
+        Assert.InRange(Math.Sqrt(V.Average(Function(Q) (Q - Mean) ^ 2)), 15 / 1.6 * 0.95, 15 / 1.6 * 1.05)
     End Sub
 
     <Fact>
@@ -238,6 +255,8 @@ Public Class LibraryTests
         Dim GMST = 8 * 3600 + 34 * 60 + 57.0896
         Dim GST = TimeLib.UTtoGST(UT)
         Assert.InRange(GST.TimeOfDay.TotalSeconds - GMST, -0.2, 0.2)
+        ' Before 1900 too: 1850 January 1, 0h UT is JD 2396758.5, mean sidereal time 6h41m10.09s.
+        Assert.InRange(TimeLib.UTtoGST(New Date(1850, 1, 1)).TimeOfDay.TotalSeconds - (6 * 3600 + 41 * 60 + 10.09), -0.2, 0.2)
         ' At longitude 75 W local sidereal time is 5 hours less.
         Assert.Equal((GMST - 5 * 3600) / 86400 * 2 * Math.PI, TimeLib.LSTtoLSTRad(TimeLib.GSTtoLST(GST, -75)), 5)
 

@@ -45,4 +45,13 @@ Public Class MathLibTests
         Assert.NotEqual(1.0, C(0), 2)
         Assert.True(RMS2 > 0.5)
     End Sub
+
+    <Fact>
+    Public Sub MedianAndPercentileCountFromTheSmallestValue()
+        ' Two values are sorted too; the median is the upper one.
+        Assert.Equal(3.0, MathLib.Median(New Double() {3, 1, 0}, 2))
+        ' The 75th percentile of 1 to 5 is 4. The array holds one value more than is sorted.
+        Dim Index As Integer
+        Assert.Equal(4.0, MathLib.PercentileValue(New Double() {5, 1, 4, 2, 3, 99}, 5, 75, Index))
+    End Sub
 End Class
