@@ -79,6 +79,8 @@ Public Class FocusRunTests
                    Dim E = Prog.Forms.fMain.Extracted(0)
                    Dim Star = E.Plate.Take(E.NumPlate).OrderBy(Function(P) (P.Xcen - S.StarX) ^ 2 + (P.Ycen - S.StarY) ^ 2).First()
                    Assert.Equal(Math.Round(2 * Star.RMS, 2), CDbl(S.lblTable(3, 0).Text))
+                   ' Open, it is also a focus run window for the tests that follow.
+                   S.Close()
                End Sub)
     End Sub
 
