@@ -39,7 +39,7 @@ Public Class fAnalyzeAllPSCSVFiles
         Dim Filter As String
         Dim Airmass, JDObs As Double
         Dim N1, N2 As Integer
-        Dim RAImCenRad, DecImCenRad, WRMS, AveBG, ImScale As Double 'ArcSecs per pixel
+        Dim RAImCenRad, DecImCenRad, WRMS, AveBG, ImScale As Double 'pixels per radian
         Dim MagOffset, Exposure, ApRadius, BG0Radius, BG1Radius As Double 'ArcSecs
         Dim DateObsStr As String
         Dim Alt, Az, Theta As Double
