@@ -77,6 +77,13 @@ Public Class HiddenPiecesTests
                    Assert.Equal(260.0, Im.Data(12, 10), 3)
                    Assert.Equal(260.0, Im.DataMax, 3)
                    Assert.Equal(10.0, Im.Data(2, 5), 3)
+                   ' Of two planes the brighter, here the second, is taken.
+                   UI.Files.Enqueue(WriteCube("lucky2.fits", {50.0, 300.0}, {8, 12}, {16, 10}, False))
+                   M.OpenFITSCubeToolStripMenuItem.PerformClick()
+                   UI.Pump()
+                   M.cmdLucky.PerformClick()
+                   UI.Pump()
+                   Assert.Equal(310.0, M.ImageData(0).Data(12, 10), 3)
                    ' The next test starts with a fresh main window, not one showing this cube.
                    M.Close()
                    UI.Pump()
