@@ -408,7 +408,7 @@ Public Class fSpeckle
             lblStatus2.Text = "Processing image number " & CStr(I) & " of " & CStr(NPlanes)
             lblStatus2.ForeColor = Color.DarkRed
             Application.DoEvents()
-            ReDim PS(NP, NP)
+            Array.Clear(PS, 0, PS.Length)
             For J = 0 To N1 - 1
                 For K = 0 To N2 - 1
                     PS(J, K).X = Im.DataMP(J, K, I)
