@@ -1029,7 +1029,6 @@ Public Class StringLib
             Loop
             NLines = ISample
             NParms = MaxNP
-            DataIn.Close()
             End Using
             ReadCSV = True
         Else
@@ -1073,7 +1072,6 @@ Public Class StringLib
             Loop
             NLines = ISample
             NParms = MaxNP
-            DataIn.Close()
             End Using
             ReadTabSepValues = True
         Else
@@ -1116,7 +1114,6 @@ Public Class StringLib
             Loop
             NLines = ISample
             NParms = MaxNP
-            DataIn.Close()
             End Using
             ReadPipeSepValues = True
         Else
