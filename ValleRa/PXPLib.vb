@@ -152,6 +152,19 @@ Public Class PXPLib
     End Structure
     Private strSave As SaveType
 
+    ''' <summary>
+    ''' Lets ReadCalibration build only the types that SaveCalibration writes.
+    ''' </summary>
+    Private Class CalibrationBinder
+        Inherits System.Runtime.Serialization.SerializationBinder
+        Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+            For Each T As Type In {GetType(SaveType), GetType(CalPointType), GetType(CalPointType())}
+                If typeName = T.FullName Then Return T
+            Next
+            Throw New System.Runtime.Serialization.SerializationException("Unexpected type in the calibration file: " & typeName)
+        End Function
+    End Class
+
     Public Sub InitPointXP()
         '-----------------------------------------------------------
         ' Initializes the state of CalPointXP.
@@ -1450,6 +1463,7 @@ Public Class PXPLib
                 Dim Buffer() As Byte
 
                 Bin = New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
+                Bin.Binder = New CalibrationBinder()
 
                 Buffer = My.Computer.FileSystem.ReadAllBytes(FullFileName)
                 strSave = Bin.Deserialize(New System.IO.MemoryStream(Buffer))
