@@ -525,7 +525,7 @@ Public Class GraphicsLib
                     ' The overlap test reads videobuffer, so it sees both the base image and
                     ' earlier GDI+ drawing as they are at this moment.
                     CurrentColor = videobuffer.GetPixel(i, j)
-                    If CurrentColor = Col Then
+                    If CurrentColor.ToArgb = Col.ToArgb Then
                         StringTooLong = True
                     End If
                 Next
@@ -792,7 +792,7 @@ Public Class GraphicsLib
                     Dist = DistanceToLine(X0, Y0, X1, Y1, i, j)
                     'use gaussian distribution
                     Alfa = 2.71828 ^ (-(Dist ^ 2) / (2 * Sigma ^ 2))
-                    Call DrawBasePixelAlfa(CInt(i), CInt(j), Alfa, B, G, R)
+                    Call DrawBasePixelAlfa(CInt(i), CInt(j), Alfa, R, G, B)
                 Next
             Next
         Else
@@ -812,7 +812,7 @@ Public Class GraphicsLib
                     Dist = DistanceToLine(X0, Y0, X1, Y1, i, j)
                     'use gaussian distribution
                     Alfa = 2.71828 ^ (-(Dist ^ 2) / (2 * Sigma ^ 2))
-                    Call DrawBasePixelAlfa(CInt(i), CInt(j), Alfa, B, G, R)
+                    Call DrawBasePixelAlfa(CInt(i), CInt(j), Alfa, R, G, B)
                 Next
             Next
         End If

@@ -2235,7 +2235,7 @@ Public Class ImageLib
         Dim ByteArray As Byte(), KeywordStr As String, BinWriter As BinaryWriter
         Dim Fstream As System.IO.FileStream, k As Byte
         Dim NumPlanes As Integer, BitsPresent As Boolean, value As Single
-        Dim sw As New IO.StreamWriter(FullFileName, False)
+        Dim sw As IO.StreamWriter
         ' With UseHeaderArray, NAXIS, BITPIX, NAXIS1 and NAXIS2 must be present and numeric in the
         ' stored header, or CInt throws. The stored header is then written unchanged.
         If UseHeaderArray And Im.NumHeader > 0 Then
@@ -2265,6 +2265,7 @@ Public Class ImageLib
         Im.BScale = 1.0
         If Im.BitsPerPix = -32 Then Im.BZero = 0.0
         If Not UseHeaderArray Or Im.NumHeader = 0 Then CreateHeaderFromData(Im)
+        sw = New IO.StreamWriter(FullFileName, False)
         For i = 0 To Im.NumHeader - 1
             KeywordStr = Im.Header(i)
             sw.Write(KeywordStr)
@@ -2289,7 +2290,7 @@ Public Class ImageLib
         ' x 100 at 16 bits is 20000 bytes, 20000 mod 2880 = 2720, so 160 bytes are added.
         FITSLeft = NumBytes Mod 2880
         If FITSLeft > 0 Then PS = 2880 - FITSLeft Else PS = 0
-        ReDim ByteArray(NumBytes + PS)
+        ReDim ByteArray(NumBytes + PS - 1)
         If Im.BitsPerPix = 16 Then
             ByteNumber = 0
             For h = 0 To NumPlanes - 1

@@ -575,7 +575,7 @@ Public Class PlotLib
                     If i < 0 Or i > picW - 1 Or j < 0 Or j > picH - 1 Then GoTo SkipCheck
                     ' Overlap is detected only as pixels exactly equal to Col, so text of another
                     ' colour does not block.
-                    If videobuffer.GetPixel(i, j) = Col Then DoNotDraw = True
+                    If videobuffer.GetPixel(i, j).ToArgb = Col.ToArgb Then DoNotDraw = True
                 Next j
             Next i
         End If

@@ -30,6 +30,13 @@ Public Class LibraryTests
         Assert.Equal(D(150), R.RARad, 6) : Assert.Equal(D(-30), R.DecRad, 6)
         ' 3 pixels of 9 um at 1000 mm focal length, in arcminutes.
         Assert.Equal(3 * 0.009 / 1000 * 180 / Math.PI * 60, R.ImageSizeX, 6)
+        ' Header and pixels fill whole 2880-byte blocks; an image that can't be written (8 bits)
+        ' leaves the file as it was.
+        Assert.Equal(0L, New FileInfo(Path.Combine(Dir, "lib16.fits")).Length Mod 2880)
+        Dim Bad As ImageLib.ImageType
+        Bad.BitsPerPix = 8 : Bad.NAxis = 2 : Bad.N1 = 1 : Bad.N2 = 1
+        ImageLib.WriteFITS(Bad, Path.Combine(Dir, "lib16.fits"))
+        Assert.True(ImageLib.ReadFITS(Path.Combine(Dir, "lib16.fits"), R))
 
         ' A -32 bit cube of three planes; Data comes back as the sum of the planes.
         Dim C As ImageLib.ImageType
@@ -47,6 +54,28 @@ Public Class LibraryTests
         Assert.Equal(3, R.N3)
         Assert.Equal(C.DataMP, R.DataMP)
         Assert.Equal(3 * (1 + 2) - 3.75F, R.Data(1, 1))
+    End Sub
+
+    <Fact>
+    Public Sub DrawingKeepsTheColourAndClippedLabelsSeeTheirOwnColour()
+        Using P As New Windows.Forms.PictureBox With {.Width = 200, .Height = 80}
+            Dim G As New GraphicsLib(P)
+            Dim R, Gr, B As Byte
+            G.DrawLineAntiAlias(5, 10, 55, 10, 1, 200, 0, 50)
+            G.GetBasePixel(30, 10, R, Gr, B)
+            Assert.Equal({200, 0, 50}, {CInt(R), CInt(Gr), CInt(B)})
+            ' A clipped label in a named colour is not drawn over a pixel of that colour.
+            G.DrawBasePixelAlfa(22, 42, 1, 255, 0, 0)
+            G.LoadBaseImage()
+            G.DrawText("WWW", 20, 40, Drawing.Color.Red, Size:=20, Clip:=True)
+            Dim NumRed = 0
+            For I = 0 To 199
+                For J = 0 To 79
+                    If G.GetPix(I, J).ToArgb = Drawing.Color.Red.ToArgb Then NumRed += 1
+                Next
+            Next
+            Assert.Equal(1, NumRed)
+        End Using
     End Sub
 
     <Fact>
