@@ -51,6 +51,10 @@ Public Class fCombine
     End Sub
 
     Private Sub cmdCombine_Click(sender As Object, e As EventArgs) Handles cmdCombine.Click
+        If rbSigma.Checked And Not IsNumeric(txtSigma.Text) Then
+            MsgBox("Sigma is non-numeric")
+            Exit Sub
+        End If
         ' All sixteen image slots in the main form are released before any input is loaded. The
         ' new result goes into slot 0.
         fMain.ImageNum = -1

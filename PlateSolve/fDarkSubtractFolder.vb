@@ -149,6 +149,7 @@ Public Class fDarkSubtractFolder
             lblNumFiles.Text = NumFiles
 
             For N = 0 To NumFolders - 1
+                If Kill Then Exit For
                 FolderName = SubFolderPath(N)
                 ProcessDirectory(FolderName)
 
@@ -238,6 +239,7 @@ Public Class fDarkSubtractFolder
         End If
 
         For N = 0 To NumFiles - 1
+            If Kill Then Exit Sub
             Dim ImageName As String
 
             ImageName = FitsFiles(N)

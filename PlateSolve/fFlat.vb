@@ -172,7 +172,10 @@ Public Class fFlat
                 System.Windows.Forms.Application.DoEvents()
 
                 img = Nothing
-                ReadFITS(ImageFileName(i), ImOriginal, img, True, 0)
+                If Not ReadFITS(ImageFileName(i), ImOriginal, img, True, 0) Then
+                    MsgBox("Can't open " & ImageFileName(i))
+                    Exit Sub
+                End If
                 ' A fresh flat array is sized to each image, so images in one batch may differ in
                 ' size.
                 ImFlat.Data = (New Single(ImOriginal.N1 - 1, ImOriginal.N2 - 1) {})

@@ -20,20 +20,19 @@ Public Class fParms
         chkTriangles.Checked = Config.UC4Triangles
     End Sub
     Public Sub GetParms()
-        ' CInt and CDbl throw on empty or non-numeric text. Fields are written in order, so a
-        ' throw leaves earlier Config values changed and later ones untouched. CInt rounds half to
-        ' even, so "2.5" gives 2.
-        Config.MinStarSize = CInt(txtMinStarSize.Text)
-        Config.MaxError = CDbl(txtMaxPosError.Text)
-        ' The aspect box is hidden but still parsed here, so it must always hold a number.
-        Config.AspectRatio = CDbl(txtAspectXdivY.Text)
-        Config.Epoch = CDbl(txtEpoch.Text)
-        Config.MinSNR = CDbl(txtMinSNR.Text)
-        Config.XSizeDefault = CDbl(txtXSize.Text)
-        Config.YSizeDefault = CDbl(txtYSize.Text)
-        Config.Saturation = CDbl(txtSaturation.Text)
-        Config.MaxMatchTime = CDbl(txtMaxMatchTime.Text)
-        Config.MaxStars = CInt(txtMaxStars.Text)
+        ' A box that is empty or holds no number leaves its Config value unchanged. CInt rounds
+        ' half to even, so "2.5" gives 2.
+        If IsNumeric(txtMinStarSize.Text) Then Config.MinStarSize = CInt(txtMinStarSize.Text)
+        If IsNumeric(txtMaxPosError.Text) Then Config.MaxError = CDbl(txtMaxPosError.Text)
+        ' The aspect box is hidden but still parsed here.
+        If IsNumeric(txtAspectXdivY.Text) Then Config.AspectRatio = CDbl(txtAspectXdivY.Text)
+        If IsNumeric(txtEpoch.Text) Then Config.Epoch = CDbl(txtEpoch.Text)
+        If IsNumeric(txtMinSNR.Text) Then Config.MinSNR = CDbl(txtMinSNR.Text)
+        If IsNumeric(txtXSize.Text) Then Config.XSizeDefault = CDbl(txtXSize.Text)
+        If IsNumeric(txtYSize.Text) Then Config.YSizeDefault = CDbl(txtYSize.Text)
+        If IsNumeric(txtSaturation.Text) Then Config.Saturation = CDbl(txtSaturation.Text)
+        If IsNumeric(txtMaxMatchTime.Text) Then Config.MaxMatchTime = CDbl(txtMaxMatchTime.Text)
+        If IsNumeric(txtMaxStars.Text) Then Config.MaxStars = CInt(txtMaxStars.Text)
         If rbNormal.Checked = True Then Config.CatalogDepth = 0
         If rbDeep.Checked = True Then Config.CatalogDepth = 1
         If rbVeryDeep.Checked = True Then Config.CatalogDepth = 2

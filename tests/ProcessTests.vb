@@ -158,6 +158,11 @@ Public Class ProcessTests
                 Assert.Equal("1.6", F.txtSigma.Text)
                 F.cmdCombine.PerformClick()
                 AssertImage(Function(I, J) If(I = 5 And J = 5, 10, Ripple(I, J) * 10 + 1.5), Shown())
+                ' A sigma that is no number stops the combine before the shown image is let go.
+                F.txtSigma.Text = ""
+                F.cmdCombine.PerformClick()
+                Assert.Contains("Sigma is non-numeric", UI.Messages)
+                AssertImage(Function(I, J) If(I = 5 And J = 5, 10, Ripple(I, J) * 10 + 1.5), Shown())
             End Sub)
     End Sub
 
@@ -235,6 +240,11 @@ Public Class ProcessTests
                 For Each S In {"n1", "n2"}
                     AssertImage(Function(I, J) P(I, J) - 50 - Ripple(I, J), Pixels(Path.Combine(Folder, "DarkSubtracted", S, S & "_D.fit")))
                 Next
+                ' Stop, pressed while the first image is open, ends the run after it.
+                Directory.Delete(Path.Combine(Folder, "DarkSubtracted"), True)
+                AddHandler F.lblFileName.TextChanged, Sub() If F.lblFileName.Text <> "" And F.cmdStart.Text = "Stop" Then F.cmdStart.PerformClick()
+                F.cmdStart.PerformClick()
+                Assert.Single(Directory.GetFiles(Path.Combine(Folder, "DarkSubtracted"), "*_D.fit", SearchOption.AllDirectories))
             End Sub)
     End Sub
 
@@ -253,6 +263,11 @@ Public Class ProcessTests
                 For Each Pt In {(20, 20), (20, 108), (108, 20), (108, 108)}
                     Assert.InRange((S(Pt.Item1, Pt.Item2) - Ripple(Pt.Item1, Pt.Item2)) / (S(64, 64) - Ripple(64, 64)), 0.98, 1.02)
                 Next
+                ' A file that is no FITS image is reported and nothing is made from it.
+                File.WriteAllText(Path.Combine(Dir, "text.fit"), "no image")
+                UI.Files.Enqueue(Quoted(Path.Combine(Dir, "text.fit"))) : F.cmdSelectImages.PerformClick()
+                F.cmdContinue.PerformClick()
+                Assert.Contains("Can't open " & Path.Combine(Dir, "text.fit"), UI.Messages)
             End Sub)
     End Sub
 

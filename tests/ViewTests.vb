@@ -199,6 +199,13 @@ Public Class ViewTests
                    Prog.Forms.fParms.txtMaxStars.Text = "5"
                    Prog.Forms.fParms.cmdCancel.PerformClick()
                    Assert.Equal(321, Config.MaxStars)
+                   ' An emptied box keeps its value; the others are taken.
+                   Dim MaxError = Config.MaxError
+                   F.ParametersToolStripMenuItem.PerformClick()
+                   Prog.Forms.fParms.txtMaxPosError.Text = ""
+                   Prog.Forms.fParms.txtMaxStars.Text = "400"
+                   Prog.Forms.fParms.cmdOK.PerformClick()
+                   Assert.Equal(MaxError, Config.MaxError) : Assert.Equal(400, Config.MaxStars)
                End Sub)
     End Sub
 
